@@ -1,0 +1,12 @@
+Public Class dbConvertForm
+    Private Sub CloseMe_Click(sender As Object, e As EventArgs) Handles CloseMe.Click
+        ' Only place Main is re-enabled; the form has no close box.
+        Main.Enabled = True
+
+        Me.Close()
+    End Sub
+
+    Private Sub dbConvertForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Main.Enabled = False
+    End Sub
+End Class
