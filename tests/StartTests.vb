@@ -1,0 +1,58 @@
+Imports System.Data.SQLite
+
+''' <summary>Job 1: a new or older mrd.db at start, and the saved settings.</summary>
+Public Class StartTests
+    <Fact>
+    Public Sub CreateDB_MakesBothRootsWithIdOne()
+        NewDataFolder()
+        Dim creds = Query("select id, ParentID from Credentials where Name='Credentials'")
+        Dim conns = Query("select id, ParentID, Type from Connections where Name='Connections'")
+        Assert.Equal(1L, creds.Rows(0)("id"))
+        Assert.Equal(1L, conns.Rows(0)("id"))
+        Assert.Equal("RootFolder", conns.Rows(0)("Type"))
+    End Sub
+
+    <Fact>
+    Public Sub OlderDatabase_GetsPuttyAndGatewayColumns()
+        NewDataFolder(False)
+        Using connection As New SQLiteConnection(Main.myDataSource)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = "CREATE TABLE Credentials (id integer PRIMARY KEY NOT NULL, Name text NOT NULL, Guid text, UseSSH text, SSHSettings text, Description text, UserName text, Password text, Domain text, PasswordPrompt text, ParentID integer NOT NULL, Sorted text, OrderBy integer);" &
+                    "CREATE TABLE Connections (id integer PRIMARY KEY NOT NULL, Type text NOT NULL, Name text NOT NULL, Description text, Credentials text, Sorted text, ServerName text, ParentID integer, OrderBy integer);"
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        dbFunctions.CheckPuttyDB()
+        dbFunctions.CheckRDPGatewayDB()
+        Dim conns = Query("select * from Connections")
+        Dim creds = Query("select * from Credentials")
+        Assert.True(conns.Columns.Contains("PuttySession"))
+        Assert.True(conns.Columns.Contains("Protocol"))
+        Assert.True(creds.Columns.Contains("GatewayHostname"))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigSave_ComesBackThroughLoad()
+        Dim home As String = Path.Combine(Path.GetTempPath(), "mrdcfg-" & Guid.NewGuid().ToString("N"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", home)
+        Try
+            Dim config = MyRemoteDesktop.My.MyConfig.Default
+            config.FormSize = New Drawing.Size(812, 611)
+            config.Location = New Drawing.Point(40, 50)
+            config.FullScreen = "true"
+            config.InfoCheckbox = "True"
+            MyRemoteDesktop.My.MyConfig.Save()
+            config.FormSize = New Drawing.Size(1, 1)
+            config.FullScreen = "false"
+            config.InfoCheckbox = "False"
+            MyRemoteDesktop.My.MyConfig.Load()
+            Assert.Equal(New Drawing.Size(812, 611), config.FormSize)
+            Assert.Equal(New Drawing.Point(40, 50), config.Location)
+            Assert.Equal("true", config.FullScreen)
+            Assert.Equal("True", config.InfoCheckbox)
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,34 @@
+Imports System.Data.SQLite
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Points the program's default Main form at a fresh data folder with a new mrd.db, as Main_Load
+''' does at the first start, and reads rows back for the checks.
+''' </summary>
+Public Module TestDb
+    Public ReadOnly Property Main As MyRemoteDesktop.Main
+        Get
+            Return MyRemoteDesktop.My.MyProject.Forms.Main
+        End Get
+    End Property
+
+    Public Function NewDataFolder(Optional create As Boolean = True) As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "mrdtest-" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(folder)
+        Main.XMLConfigFilePath = folder
+        Main.myDataSource = "Data Source=" & folder & "mrd.db;"
+        If create Then dbFunctions.CreateDB()
+        Return folder
+    End Function
+
+    Public Function Query(sql As String) As DataTable
+        Using connection As New SQLiteConnection(Main.myDataSource)
+            connection.Open()
+            Using adapter As New SQLiteDataAdapter(sql, connection)
+                Dim table As New DataTable
+                adapter.Fill(table)
+                Return table
+            End Using
+        End Using
+    End Function
+End Module
