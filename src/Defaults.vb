@@ -146,15 +146,15 @@ Public Class Defaults
             .Resolution = Resolution.Text
             .AutoSize = AutoSize.Checked.ToString().ToLower()
             .XMLPath = XMLPathDir.Text
-            ' List index to stored value: 0 (bring here) becomes 1, 1 (leave remote) becomes 2,
-            ' and 2 (do not play) becomes 0.
+            ' The list index is stored, as the load above and the RDP connect code read it: 0
+            ' (bring here), 1 (leave remote) and 2 (do not play).
             Select Case audio.SelectedIndex
                 Case (0)
-                    .Audio = 1
-                Case (1)
-                    .Audio = 2
-                Case (2)
                     .Audio = 0
+                Case (1)
+                    .Audio = 1
+                Case (2)
+                    .Audio = 2
             End Select
             ' Indexes follow the list order, so 0 to 3 store bit depths 8, 15, 16 and 24.
             Select Case colors.SelectedIndex

@@ -422,7 +422,10 @@ Public Class Main
         'Load Quick Connect Credentials
         QuickConnectCredentialsLoad()
 
+        ' Under Mono, showing reports the window's first position, which would replace the saved one.
+        Dim SavedLocation As Point = My.MyConfigProperty.Config.Location
         Me.Show()
+        Me.Location = SavedLocation
 
         'Check for udpates
         UpdateCheck.CheckForUpdatesAppLoad()
@@ -453,7 +456,7 @@ Public Class Main
         ' maximized one.
         Me.WindowState = Windows.Forms.FormWindowState.Normal
 
-        cfg.SplitterDistance = Splitter1.SplitPosition
+        cfg.SplitterDistance = If(AutoHide, SplitterDistance, Splitter1.SplitPosition) ' while collapsed, the width to restore
         cfg.XMLPath = XMLConfigFilePath
         cfg.InfoCheckbox = Convert.ToString(InfoCheckbox.Checked)
 

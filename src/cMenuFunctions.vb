@@ -80,19 +80,19 @@ Public Class cMenuFunctions
         ConnectionSettings.ShowContentsDrag.Checked = con.ShowContentsDrag
         ConnectionSettings.Themes.Checked = con.Themes
         ConnectionSettings.BitmapCaching.Checked = con.Bitmapcaching
-        ' The stored audio value does not equal the list index: 0 picks item 2, 1 picks item 0,
-        ' and 2 picks item 1. The older "true" and "false" values map to items 1 and 0.
+        ' The stored audio value is the list index. The older "true" and "false" values map to
+        ' items 0 and 2, as Program Defaults reads them.
         Select Case con.Audio
             Case 0
-                ConnectionSettings.Audio.SelectedIndex = 2
+                ConnectionSettings.Audio.SelectedIndex = 0
             Case 1
-                ConnectionSettings.Audio.SelectedIndex = 0
+                ConnectionSettings.Audio.SelectedIndex = 1
             Case 2
-                ConnectionSettings.Audio.SelectedIndex = 1
+                ConnectionSettings.Audio.SelectedIndex = 2
             Case "true"
-                ConnectionSettings.Audio.SelectedIndex = 1
-            Case "false"
                 ConnectionSettings.Audio.SelectedIndex = 0
+            Case "false"
+                ConnectionSettings.Audio.SelectedIndex = 2
         End Select
 
         ' Colour depth in bits maps to list positions 8→0, 15→1, 16→2, 24→3. Any other depth
