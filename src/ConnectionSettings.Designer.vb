@@ -145,7 +145,6 @@ Partial Class ConnectionSettings
         'Protocol
         '
         Me.Protocol.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.Protocol.FormattingEnabled = True
         Me.Protocol.Items.AddRange(New Object() {"RDP", "SSH1", "SSH2", "Telnet", "RAW", "Serial", "Rlogin"})
         Me.Protocol.Location = New System.Drawing.Point(92, 97)
         Me.Protocol.Name = "Protocol"
@@ -190,7 +189,6 @@ Partial Class ConnectionSettings
         'Credentials
         '
         Me.Credentials.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.Credentials.FormattingEnabled = True
         Me.Credentials.Location = New System.Drawing.Point(92, 175)
         Me.Credentials.Name = "Credentials"
         Me.Credentials.Size = New System.Drawing.Size(181, 21)
@@ -203,7 +201,6 @@ Partial Class ConnectionSettings
         Me.Inherit.Name = "Inherit"
         Me.Inherit.TabIndex = 8
         Me.Inherit.Text = "Inherit Credentials from parent folder"
-        Me.Inherit.UseVisualStyleBackColor = True
         '
         'GroupBox2
         '
@@ -233,7 +230,6 @@ Partial Class ConnectionSettings
         Me.Console.Name = "Console"
         Me.Console.TabIndex = 0
         Me.Console.Text = "Connect to console"
-        Me.Console.UseVisualStyleBackColor = True
         '
         'LocalDrives
         '
@@ -242,7 +238,6 @@ Partial Class ConnectionSettings
         Me.LocalDrives.Name = "LocalDrives"
         Me.LocalDrives.TabIndex = 1
         Me.LocalDrives.Text = "Local drives"
-        Me.LocalDrives.UseVisualStyleBackColor = True
         '
         'Printer
         '
@@ -251,7 +246,6 @@ Partial Class ConnectionSettings
         Me.Printer.Name = "Printer"
         Me.Printer.TabIndex = 2
         Me.Printer.Text = "Printer"
-        Me.Printer.UseVisualStyleBackColor = True
         '
         'Serial
         '
@@ -260,7 +254,6 @@ Partial Class ConnectionSettings
         Me.Serial.Name = "Serial"
         Me.Serial.TabIndex = 3
         Me.Serial.Text = "Serial ports"
-        Me.Serial.UseVisualStyleBackColor = True
         '
         'Clipboard
         '
@@ -269,7 +262,6 @@ Partial Class ConnectionSettings
         Me.Clipboard.Name = "Clipboard"
         Me.Clipboard.TabIndex = 4
         Me.Clipboard.Text = "Clipboard"
-        Me.Clipboard.UseVisualStyleBackColor = True
         '
         'SmartCard
         '
@@ -278,7 +270,6 @@ Partial Class ConnectionSettings
         Me.SmartCard.Name = "SmartCard"
         Me.SmartCard.TabIndex = 5
         Me.SmartCard.Text = "SmartCard"
-        Me.SmartCard.UseVisualStyleBackColor = True
         '
         'Label8
         '
@@ -290,7 +281,6 @@ Partial Class ConnectionSettings
         'Keyboard
         '
         Me.Keyboard.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.Keyboard.FormattingEnabled = True
         Me.Keyboard.Items.AddRange(New Object() {"In full screen mode only", "On the local computer", "On the remote computer"})
         Me.Keyboard.Location = New System.Drawing.Point(92, 94)
         Me.Keyboard.Name = "Keyboard"
@@ -307,7 +297,6 @@ Partial Class ConnectionSettings
         'Colors
         '
         Me.Colors.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.Colors.FormattingEnabled = True
         Me.Colors.Items.AddRange(New Object() {"256 Colors", "High Color (15 bit)", "High Color (16 bit)", "True Color (24 bit)"})
         Me.Colors.Location = New System.Drawing.Point(92, 121)
         Me.Colors.Name = "Colors"
@@ -324,7 +313,6 @@ Partial Class ConnectionSettings
         'Audio
         '
         Me.Audio.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.Audio.FormattingEnabled = True
         Me.Audio.Items.AddRange(New Object() {"Bring to this computer", "Leave at remote computer", "Do not play"})
         Me.Audio.Location = New System.Drawing.Point(92, 148)
         Me.Audio.Name = "Audio"
@@ -352,7 +340,6 @@ Partial Class ConnectionSettings
         Me.SeparateWindowTrue.TabIndex = 0
         Me.SeparateWindowTrue.TabStop = True
         Me.SeparateWindowTrue.Text = "Separate Window"
-        Me.SeparateWindowTrue.UseVisualStyleBackColor = True
         '
         'SeparateWindowFalse
         '
@@ -362,7 +349,6 @@ Partial Class ConnectionSettings
         Me.SeparateWindowFalse.TabIndex = 1
         Me.SeparateWindowFalse.TabStop = True
         Me.SeparateWindowFalse.Text = "Tab View"
-        Me.SeparateWindowFalse.UseVisualStyleBackColor = True
         '
         'AutoSize
         '
@@ -371,12 +357,10 @@ Partial Class ConnectionSettings
         Me.AutoSize.Name = "AutoSize"
         Me.AutoSize.TabIndex = 2
         Me.AutoSize.Text = "Auto size"
-        Me.AutoSize.UseVisualStyleBackColor = True
         '
         'Resolution
         '
         Me.Resolution.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.Resolution.FormattingEnabled = True
         Me.Resolution.Items.AddRange(New Object() {"640 x 480", "800 x 600", "1024 x 768", "1280 x 720", "1280 x 800", "1280 x 1024", "1600 x 1200", "1680 x 1050", "1920 x 1080"})
         Me.Resolution.Location = New System.Drawing.Point(18, 90)
         Me.Resolution.Name = "Resolution"
@@ -403,7 +387,6 @@ Partial Class ConnectionSettings
         Me.DesktopBackground.Name = "DesktopBackground"
         Me.DesktopBackground.TabIndex = 0
         Me.DesktopBackground.Text = "Desktop Background"
-        Me.DesktopBackground.UseVisualStyleBackColor = True
         '
         'ShowContentsDrag
         '
@@ -412,7 +395,6 @@ Partial Class ConnectionSettings
         Me.ShowContentsDrag.Name = "ShowContentsDrag"
         Me.ShowContentsDrag.TabIndex = 1
         Me.ShowContentsDrag.Text = "Show contents of" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "window while dragging"
-        Me.ShowContentsDrag.UseVisualStyleBackColor = True
         '
         'Themes
         '
@@ -421,7 +403,6 @@ Partial Class ConnectionSettings
         Me.Themes.Name = "Themes"
         Me.Themes.TabIndex = 2
         Me.Themes.Text = "Themes"
-        Me.Themes.UseVisualStyleBackColor = True
         '
         'BitmapCaching
         '
@@ -430,7 +411,6 @@ Partial Class ConnectionSettings
         Me.BitmapCaching.Name = "BitmapCaching"
         Me.BitmapCaching.TabIndex = 3
         Me.BitmapCaching.Text = "Bitmap caching"
-        Me.BitmapCaching.UseVisualStyleBackColor = True
         '
         'OK
         '
@@ -439,7 +419,6 @@ Partial Class ConnectionSettings
         Me.OK.Size = New System.Drawing.Size(114, 26)
         Me.OK.TabIndex = 4
         Me.OK.Text = "OK"
-        Me.OK.UseVisualStyleBackColor = True
         '
         'Cancel
         '
@@ -449,7 +428,6 @@ Partial Class ConnectionSettings
         Me.Cancel.Size = New System.Drawing.Size(114, 26)
         Me.Cancel.TabIndex = 5
         Me.Cancel.Text = "Cancel"
-        Me.Cancel.UseVisualStyleBackColor = True
         '
         'ConnectionSettings
         '

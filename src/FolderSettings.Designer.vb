@@ -70,7 +70,6 @@ Partial Class FolderSettings
         'Credentials
         '
         Me.Credentials.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.Credentials.FormattingEnabled = True
         Me.Credentials.Location = New System.Drawing.Point(98, 64)
         Me.Credentials.Name = "Credentials"
         Me.Credentials.Size = New System.Drawing.Size(200, 21)
@@ -83,7 +82,6 @@ Partial Class FolderSettings
         Me.OK.Size = New System.Drawing.Size(95, 26)
         Me.OK.TabIndex = 3
         Me.OK.Text = "OK"
-        Me.OK.UseVisualStyleBackColor = True
         '
         'Cancel
         '
@@ -93,7 +91,6 @@ Partial Class FolderSettings
         Me.Cancel.Size = New System.Drawing.Size(95, 26)
         Me.Cancel.TabIndex = 4
         Me.Cancel.Text = "Cancel"
-        Me.Cancel.UseVisualStyleBackColor = True
         '
         'FolderSettings
         '

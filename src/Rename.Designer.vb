@@ -49,7 +49,6 @@ Partial Class Rename
         Me.OK.Size = New System.Drawing.Size(95, 26)
         Me.OK.TabIndex = 1
         Me.OK.Text = "OK"
-        Me.OK.UseVisualStyleBackColor = True
         '
         'Cancel
         '
@@ -59,7 +58,6 @@ Partial Class Rename
         Me.Cancel.Size = New System.Drawing.Size(95, 26)
         Me.Cancel.TabIndex = 2
         Me.Cancel.Text = "Cancel"
-        Me.Cancel.UseVisualStyleBackColor = True
         '
         'Rename
         '
