@@ -5,7 +5,7 @@ Public Class ConnectionSettings
     ''' <summary>The Credentials value of a row that uses no credentials ("-" in the lists).</summary>
     Friend Const NoCredentials As String = "00000000-0000-0000-0000-000000000000"
     ' Stored Audio and Colors values by list position, as Defaults keeps them in Config.xml.
-    Private Shared ReadOnly AudioValues() As String = {"1", "2", "0"}
+    Private Shared ReadOnly AudioValues() As String = {"0", "1", "2"}
     Private Shared ReadOnly ColorValues() As String = {"8", "15", "16", "24"}
 
 #Region "Subs"

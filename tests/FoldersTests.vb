@@ -145,7 +145,7 @@ Public Class FoldersTests
         Dim saved = {config.Resolution, config.Audio, config.Colors, config.Console}
         Try
             config.Resolution = "800 x 600"
-            config.Audio = "0"
+            config.Audio = "1"
             config.Colors = "24"
             config.Console = "true"
             cMenuFunctions.NewConnectionToolStripMenuItem()
@@ -156,7 +156,7 @@ Public Class FoldersTests
         Dim r = Query("select * from Connections where Type='Connection'").Rows(0)
         Assert.Equal("New Connection", r("Name"))
         Assert.Equal("800", r("ResolutionX"))
-        Assert.Equal("0", r("Audio"))
+        Assert.Equal("1", r("Audio"))
         Assert.Equal("24", r("Colors"))
         Assert.Equal("true", r("Console"))
         Assert.Equal(ConnectionSettings.NoCredentials, r("Credentials"))
