@@ -8,7 +8,7 @@ Public Class SSH
     Dim plainText As String = ""
     Dim cipherText As String = ""
     Dim passPhrase As String = System.Security.Principal.WindowsIdentity.GetCurrent().Name
-    Dim saltValue As String = System.Security.Principal.WindowsIdentity.GetCurrent().User.ToString()
+    Dim saltValue As String = SHA1.UserSID()
     Dim hashAlgorithm As String = "SHA1"
     Dim passwordIterations As Integer = 2
     Dim initVector As String = "@1B2c3D4e5F6g7H8"

@@ -6,7 +6,7 @@ Public Class ConnectRDP
     End Sub
     Private Shared Sub GetCredentials(ByVal CredentialsGuid As String, ByRef CredentialsName As String, ByRef CredentialsUsername As String, ByRef CredentialsPassword As String, ByRef CredentialsDomain As String, ByRef CredentialsUseSSH As String, ByRef CredentialsSSHSettings As String, ByRef GatewayHostname As String, ByRef GatewayUsername As String, ByRef GatewayPassword As String, ByRef GatewayDomain As String, ByRef UseGateway As String)
         Dim Username As String = Security.Principal.WindowsIdentity.GetCurrent().Name
-        Dim UserSID As String = Security.Principal.WindowsIdentity.GetCurrent().User.ToString()
+        Dim UserSID As String = SHA1.UserSID()
         Dim hash As String = "SHA1"
         Dim iterations As Integer = 2
         Dim salt As String = "@1B2c3D4e5F6g7H8" '16 chars
@@ -33,7 +33,7 @@ Public Class ConnectRDP
         'decrypt sshsettings
         Dim PW As String
         Dim Username As String = Security.Principal.WindowsIdentity.GetCurrent().Name
-        Dim UserSID As String = Security.Principal.WindowsIdentity.GetCurrent().User.ToString()
+        Dim UserSID As String = SHA1.UserSID()
         Dim hash As String = "SHA1"
         Dim iterations As Integer = 2
         Dim salt As String = "@1B2c3D4e5F6g7H8" '16 chars
