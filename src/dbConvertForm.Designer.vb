@@ -57,7 +57,6 @@ Partial Class dbConvertForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(284, 262)
         Me.ControlBox = False
         Me.Controls.Add(Me.CloseMe)
         Me.Controls.Add(Me.Status)
@@ -68,6 +67,9 @@ Partial Class dbConvertForm
         Me.Name = "dbConvertForm"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Importing XML Data"
+        ' After Text: with ControlBox False and no Text yet, Mono sizes the form without its caption,
+        ' which then covers the Close button.
+        Me.ClientSize = New System.Drawing.Size(284, 262)
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

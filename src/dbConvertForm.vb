@@ -7,6 +7,8 @@ Public Class dbConvertForm
     End Sub
 
     Private Sub dbConvertForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Main.Enabled = False
+        ' Posted, not set here: this runs inside Main_Load, and Mono then disables Main's own window
+        ' as its handle is finished, which Main.Enabled = True never undoes.
+        Me.BeginInvoke(New MethodInvoker(Sub() Main.Enabled = False))
     End Sub
 End Class

@@ -169,7 +169,7 @@ Public Class dbFunctions
     Private Shared Sub ImportCredentials()
         ' Load the config file
         Dim xmlConnectionsDoc As XmlDocument = New XmlDocument()
-        xmlConnectionsDoc.Load(Main.XMLConfigFilePath & "Credentials.xml")
+        xmlConnectionsDoc.Load(Main.XMLConfigFilePath & "credentials.xml")
 
         Dim sqliteConnection As New System.Data.SQLite.SQLiteConnection
         sqliteConnection.ConnectionString = Main.myDataSource
@@ -221,7 +221,7 @@ Public Class dbFunctions
     End Sub
 
     Private Shared Sub preImportConnections()
-        Dim xFileName = "Servers.xml", elem As XmlNode
+        Dim xFileName = "servers.xml", elem As XmlNode
         Dim FullString As String = "/*"
         Dim xDoc As New XmlDocument
         xDoc.Load(Main.XMLConfigFilePath & xFileName)
@@ -278,76 +278,78 @@ Public Class dbFunctions
                 strName = e.Attributes.GetNamedItem("Name").Value
                 strServerName = e.Attributes.GetNamedItem("ServerName").Value
 
-                Select Case e.LocalName
-                    Case "Description"
-                        strDescription = e.InnerText
-                    Case "Credentials"
-                        strCredentials = e.InnerText
-                    Case "AutoSize"
-                        strAutoSize = e.InnerText
-                    Case "Console"
-                        strConsole = e.InnerText
-                    Case "InheritCredentials"
-                        strInheritCredentials = e.InnerText
-                    Case "LocalDrives"
-                        strLocalDrives = e.InnerText
-                    Case "Printer"
-                        strPrinter = e.InnerText
-                    Case "ResolutionY"
-                        Select Case e.InnerText
-                            Case "480"
-                                strResolutionX = "640"
-                                strResolutionY = "480"
-                            Case "600"
-                                strResolutionX = "800"
-                                strResolutionY = "600"
-                            Case "768"
-                                strResolutionX = "1024"
-                                strResolutionY = "768"
-                            Case "800"
-                                strResolutionX = "1280"
-                                strResolutionY = "800"
-                            Case "1024"
-                                strResolutionX = "1280"
-                                strResolutionY = "1024"
-                            Case "1200"
-                                strResolutionX = "1600"
-                                strResolutionY = "1200"
-                            Case "720"
-                                strResolutionX = "1280"
-                                strResolutionY = "720"
-                            Case "1050"
-                                strResolutionX = "1680"
-                                strResolutionY = "1050"
-                            Case "1080"
-                                strResolutionX = "1920"
-                                strResolutionY = "1080"
-                        End Select
-                    Case "Serial"
-                        strSerial = e.InnerText
-                    Case "SmartCard"
-                        strSmartCard = e.InnerText
-                    Case "Port"
-                        strPort = e.InnerText
-                    Case "SeparateWindow"
-                        strSeparateWindow = e.InnerText
-                    Case "Clipboard"
-                        strclipboard = e.InnerText.ToLower
-                    Case "Colors"
-                        strbitsperpixel = e.InnerText
-                    Case "Audio"
-                        strsound = e.InnerText
-                    Case "Keyboard"
-                        strKeyboard = e.InnerText
-                    Case "DesktopBackground"
-                        strDesktopBackground = e.InnerText.ToLower
-                    Case "ShowContentsDrag"
-                        strShowContentsDrag = e.InnerText.ToLower
-                    Case "Themes"
-                        strThemes = e.InnerText.ToLower
-                    Case "BitmapCaching"
-                        strBitmapCaching = e.InnerText.ToLower
-                End Select
+                For Each child As XmlNode In e.ChildNodes
+                    Select Case child.LocalName
+                        Case "Description"
+                            strDescription = child.InnerText
+                        Case "Credentials"
+                            strCredentials = child.InnerText
+                        Case "AutoSize"
+                            strAutoSize = child.InnerText
+                        Case "Console"
+                            strConsole = child.InnerText
+                        Case "InheritCredentials"
+                            strInheritCredentials = child.InnerText
+                        Case "LocalDrives"
+                            strLocalDrives = child.InnerText
+                        Case "Printer"
+                            strPrinter = child.InnerText
+                        Case "ResolutionY"
+                            Select Case child.InnerText
+                                Case "480"
+                                    strResolutionX = "640"
+                                    strResolutionY = "480"
+                                Case "600"
+                                    strResolutionX = "800"
+                                    strResolutionY = "600"
+                                Case "768"
+                                    strResolutionX = "1024"
+                                    strResolutionY = "768"
+                                Case "800"
+                                    strResolutionX = "1280"
+                                    strResolutionY = "800"
+                                Case "1024"
+                                    strResolutionX = "1280"
+                                    strResolutionY = "1024"
+                                Case "1200"
+                                    strResolutionX = "1600"
+                                    strResolutionY = "1200"
+                                Case "720"
+                                    strResolutionX = "1280"
+                                    strResolutionY = "720"
+                                Case "1050"
+                                    strResolutionX = "1680"
+                                    strResolutionY = "1050"
+                                Case "1080"
+                                    strResolutionX = "1920"
+                                    strResolutionY = "1080"
+                            End Select
+                        Case "Serial"
+                            strSerial = child.InnerText
+                        Case "SmartCard"
+                            strSmartCard = child.InnerText
+                        Case "Port"
+                            strPort = child.InnerText
+                        Case "SeparateWindow"
+                            strSeparateWindow = child.InnerText
+                        Case "Clipboard"
+                            strclipboard = child.InnerText.ToLower
+                        Case "Colors"
+                            strbitsperpixel = child.InnerText
+                        Case "Audio"
+                            strsound = child.InnerText
+                        Case "Keyboard"
+                            strKeyboard = child.InnerText
+                        Case "DesktopBackground"
+                            strDesktopBackground = child.InnerText.ToLower
+                        Case "ShowContentsDrag"
+                            strShowContentsDrag = child.InnerText.ToLower
+                        Case "Themes"
+                            strThemes = child.InnerText.ToLower
+                        Case "BitmapCaching"
+                            strBitmapCaching = child.InnerText.ToLower
+                    End Select
+                Next
                 ' Each row opens and closes the connection object around its own new command, so
                 ' the parameters never carry over between rows.
                 sqliteConnection.Open()
