@@ -279,76 +279,76 @@ Public Class dbFunctions
                 strServerName = e.Attributes.GetNamedItem("ServerName").Value
 
                 For Each child As XmlNode In e.ChildNodes
-                    Select Case child.LocalName
-                        Case "Description"
-                            strDescription = child.InnerText
-                        Case "Credentials"
-                            strCredentials = child.InnerText
-                        Case "AutoSize"
-                            strAutoSize = child.InnerText
-                        Case "Console"
-                            strConsole = child.InnerText
-                        Case "InheritCredentials"
-                            strInheritCredentials = child.InnerText
-                        Case "LocalDrives"
-                            strLocalDrives = child.InnerText
-                        Case "Printer"
-                            strPrinter = child.InnerText
-                        Case "ResolutionY"
-                            Select Case child.InnerText
-                                Case "480"
-                                    strResolutionX = "640"
-                                    strResolutionY = "480"
-                                Case "600"
-                                    strResolutionX = "800"
-                                    strResolutionY = "600"
-                                Case "768"
-                                    strResolutionX = "1024"
-                                    strResolutionY = "768"
-                                Case "800"
-                                    strResolutionX = "1280"
-                                    strResolutionY = "800"
-                                Case "1024"
-                                    strResolutionX = "1280"
-                                    strResolutionY = "1024"
-                                Case "1200"
-                                    strResolutionX = "1600"
-                                    strResolutionY = "1200"
-                                Case "720"
-                                    strResolutionX = "1280"
-                                    strResolutionY = "720"
-                                Case "1050"
-                                    strResolutionX = "1680"
-                                    strResolutionY = "1050"
-                                Case "1080"
-                                    strResolutionX = "1920"
-                                    strResolutionY = "1080"
-                            End Select
-                        Case "Serial"
-                            strSerial = child.InnerText
-                        Case "SmartCard"
-                            strSmartCard = child.InnerText
-                        Case "Port"
-                            strPort = child.InnerText
-                        Case "SeparateWindow"
-                            strSeparateWindow = child.InnerText
-                        Case "Clipboard"
-                            strclipboard = child.InnerText.ToLower
-                        Case "Colors"
-                            strbitsperpixel = child.InnerText
-                        Case "Audio"
-                            strsound = child.InnerText
-                        Case "Keyboard"
-                            strKeyboard = child.InnerText
-                        Case "DesktopBackground"
-                            strDesktopBackground = child.InnerText.ToLower
-                        Case "ShowContentsDrag"
-                            strShowContentsDrag = child.InnerText.ToLower
-                        Case "Themes"
-                            strThemes = child.InnerText.ToLower
-                        Case "BitmapCaching"
-                            strBitmapCaching = child.InnerText.ToLower
-                    End Select
+                Select Case child.LocalName
+                    Case "Description"
+                        strDescription = child.InnerText
+                    Case "Credentials"
+                        strCredentials = child.InnerText
+                    Case "AutoSize"
+                        strAutoSize = child.InnerText
+                    Case "Console"
+                        strConsole = child.InnerText
+                    Case "InheritCredentials"
+                        strInheritCredentials = child.InnerText
+                    Case "LocalDrives"
+                        strLocalDrives = child.InnerText
+                    Case "Printer"
+                        strPrinter = child.InnerText
+                    Case "ResolutionY"
+                        Select Case child.InnerText
+                            Case "480"
+                                strResolutionX = "640"
+                                strResolutionY = "480"
+                            Case "600"
+                                strResolutionX = "800"
+                                strResolutionY = "600"
+                            Case "768"
+                                strResolutionX = "1024"
+                                strResolutionY = "768"
+                            Case "800"
+                                strResolutionX = "1280"
+                                strResolutionY = "800"
+                            Case "1024"
+                                strResolutionX = "1280"
+                                strResolutionY = "1024"
+                            Case "1200"
+                                strResolutionX = "1600"
+                                strResolutionY = "1200"
+                            Case "720"
+                                strResolutionX = "1280"
+                                strResolutionY = "720"
+                            Case "1050"
+                                strResolutionX = "1680"
+                                strResolutionY = "1050"
+                            Case "1080"
+                                strResolutionX = "1920"
+                                strResolutionY = "1080"
+                        End Select
+                    Case "Serial"
+                        strSerial = child.InnerText
+                    Case "SmartCard"
+                        strSmartCard = child.InnerText
+                    Case "Port"
+                        strPort = child.InnerText
+                    Case "SeparateWindow"
+                        strSeparateWindow = child.InnerText
+                    Case "Clipboard"
+                        strclipboard = child.InnerText.ToLower
+                    Case "Colors"
+                        strbitsperpixel = child.InnerText
+                    Case "Audio"
+                        strsound = child.InnerText
+                    Case "Keyboard"
+                        strKeyboard = child.InnerText
+                    Case "DesktopBackground"
+                        strDesktopBackground = child.InnerText.ToLower
+                    Case "ShowContentsDrag"
+                        strShowContentsDrag = child.InnerText.ToLower
+                    Case "Themes"
+                        strThemes = child.InnerText.ToLower
+                    Case "BitmapCaching"
+                        strBitmapCaching = child.InnerText.ToLower
+                End Select
                 Next
                 ' Each row opens and closes the connection object around its own new command, so
                 ' the parameters never carry over between rows.
