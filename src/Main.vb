@@ -1044,6 +1044,8 @@ Public Class Main
                 UpdateButton.Visible = False
             Case 1 ' App is out of date
                 UpdateButton.Visible = True
+                ' Mono does not anchor hidden controls: the button is put back on the status bar it sits on.
+                UpdateButton.Top = StatusBar.Top
                 UpdateCheckTimer.Stop()
             Case 2, 3 ' App is up to date
                 UpdateButton.Visible = False

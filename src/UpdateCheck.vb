@@ -35,14 +35,14 @@ Public Class UpdateCheck
     Private Sub BetaCheck()
         If CBool(My.Config.BetaUpdates) = False Then
             'Check and Update URL
-            CheckUpdateURL = "https://update.example/MyRemoteDesktop/version.txt"
-            UpdateURL = "https://update.example/MyRemoteDesktop/mrdsetup.exe"
+            CheckUpdateURL = My.Config.UpdateServer & "version.txt"
+            UpdateURL = My.Config.UpdateServer & "mrdsetup.exe"
             BrowserAgent = "My Remote Desktop " & My.Application.Info.Version.ToString
             BetaUpdates.Visible = False
         Else
             'Check and Update URL
-            CheckUpdateURL = "https://update.example/MyRemoteDesktop/beta/version.txt"
-            UpdateURL = "https://update.example/MyRemoteDesktop/beta/mrdsetup.exe"
+            CheckUpdateURL = My.Config.UpdateServer & "beta/version.txt"
+            UpdateURL = My.Config.UpdateServer & "beta/mrdsetup.exe"
             BetaUpdates.Visible = True
             BrowserAgent = "My Remote Desktop " & My.Application.Info.Version.ToString & " Beta"
         End If
@@ -209,6 +209,8 @@ Public Class UpdateCheck
                         FormatNumber(MaxBytes / 1024, 0) & "KB"
                 Me.Text = "Downloading Update " & Percent & " Complete"
             Case 6
+                ' Mono ignores Close on a disabled form, and Load disabled Main.
+                Main.Enabled = True
                 Main.Close()
             Case 7
                 WarningLabel.Text = "Newer version already installed!"

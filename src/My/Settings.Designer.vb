@@ -378,6 +378,18 @@ Namespace My
             End Set
         End Property
         
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://update.example/MyRemoteDesktop/")>  _
+        Public Property UpdateServer() As String
+            Get
+                Return CType(Me("UpdateServer"),String)
+            End Get
+            Set
+                Me("UpdateServer") = value
+            End Set
+        End Property
+        
         Public Shared Sub Save()
             Dim AppData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
             Dim ConfigFile As String = AppData & "\My Remote Desktop\Config.xml"
@@ -641,6 +653,15 @@ Namespace My
                 BetaUpdatesValue.InnerText = .BetaUpdates
                 BetaUpdates.AppendChild(BetaUpdatesValue)
                 Root.AppendChild(BetaUpdates)
+
+                Dim UpdateServer As Xml.XmlNode = newxml.CreateElement("setting")
+                Dim UpdateServerName As Xml.XmlAttribute = newxml.CreateAttribute("name")
+                UpdateServerName.Value = "UpdateServer"
+                UpdateServer.Attributes.SetNamedItem(UpdateServerName)
+                Dim UpdateServerValue As Xml.XmlNode = newxml.CreateElement("value")
+                UpdateServerValue.InnerText = .UpdateServer
+                UpdateServer.AppendChild(UpdateServerValue)
+                Root.AppendChild(UpdateServer)
             End With
 
             If Not IO.Directory.Exists(ConfigDir) Then
@@ -783,6 +804,10 @@ Namespace My
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
                             Config.BetaUpdates = ConfigValue
+                        Case "UpdateServer"
+                            Dim ConfigValue As String = setting.FirstChild.InnerText
+
+                            Config.UpdateServer = ConfigValue
                     End Select
                 Next
         End Sub
