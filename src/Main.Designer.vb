@@ -415,6 +415,7 @@ Partial Class Main
         Me.QuickConnectServer.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.CustomSource
         Me.QuickConnectServer.Name = "QuickConnectServer"
         Me.QuickConnectServer.Size = New System.Drawing.Size(200, 25)
+        Me.QuickConnectServer.TextBox.MinimumSize = New System.Drawing.Size(200, 0)
         '
         'QuickConnectCredentials
         '
@@ -457,6 +458,7 @@ Partial Class Main
         Me.SearchTextBox.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.CustomSource
         Me.SearchTextBox.Name = "SearchTextBox"
         Me.SearchTextBox.Size = New System.Drawing.Size(100, 25)
+        Me.SearchTextBox.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         Me.SearchTextBox.ToolTipText = "Enter a Server Name"
         '
         'SearchButton

@@ -708,7 +708,7 @@ Public Class ConnectRDP
         If Reconnect = False Then 'initial connect
             If Main.QuickConnectCredentials.SelectedIndex = 0 Then
                 'Use Current User
-                Connect_Domain = Security.Principal.WindowsIdentity.GetCurrent().Name.Substring(0, Security.Principal.WindowsIdentity.GetCurrent().Name.IndexOf("\"))
+                Connect_Domain = Environment.UserDomainName
             Else
                 If Main.QuickConnectCredentials.Text = "-" Then
                     'No Credentials

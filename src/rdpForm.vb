@@ -95,7 +95,6 @@ Public Class rdpForm
             Main.TreeView1.SelectedNode = SelectedNode
         End If
         FormsCollection.Forms.Remove(Me)
-        MyBase.Dispose()
     End Sub
 
     Private Sub rdpForm_Move(sender As Object, e As System.EventArgs) Handles Me.Move

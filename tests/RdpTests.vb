@@ -1,0 +1,206 @@
+Imports System.Data.SQLite
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+
+''' <summary>
+''' Jobs 6, 7, 9, 10 and 11: RDP sessions against a TCP listener on 127.0.0.1 standing for the
+''' server. The client posts its disconnects to the UI thread, so the checks pump messages.
+''' </summary>
+Public Class RdpTests
+    Implements IDisposable
+
+    Private ReadOnly server As New TcpListener(IPAddress.Loopback, 0)
+    Private ReadOnly port As Integer
+
+    Public Sub New()
+        server.Start()
+        port = CType(server.LocalEndpoint, IPEndPoint).Port
+        NewDataFolder()
+        dbFunctions.CheckRDPGatewayDB()
+        Exec("insert into Credentials (id, Name, Guid, UserName, Password, Domain, UseSSH, UseGateway, ParentID) values " &
+             "(2, 'alice-cred', 'g-alice', 'alice', '', 'LAB', 'false', 'false', 1), (3, 'bob-cred', 'g-bob', 'bob', '', '', 'false', 'false', 1)")
+        Exec("insert into Connections (id, Type, Name, Description, Credentials, ParentID, OrderBy) values (2, 'Folder', 'Lab', '', 'g-bob', 1, 1)")
+        AddConnection(3, "web01", "g-alice", "false", "false")
+        AddConnection(4, "db01", "00000000-0000-0000-0000-000000000000", "true", "false")
+        AddConnection(5, "win01", "g-alice", "false", "true")
+        TreeViewLoad.CredentialsLoadSQL()
+        TreeViewLoad.ConnectionsLoadSQL()
+        Dim config = MyRemoteDesktop.My.MyConfigProperty.Config
+        config.FullScreen = "false"
+        config.RDPPort = CStr(port)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        server.Stop()
+        While Main.TabControl1.TabPages.Count > 1
+            Main.TabControl1.TabPages(1).Dispose()
+        End While
+        Main.Overview.Items.Clear()
+        Main.OverviewImages.Images.Clear()
+    End Sub
+
+    Private Sub AddConnection(id As Integer, name As String, credentials As String, inherit As String, separate As String)
+        Exec("insert into Connections (id, Type, Name, Description, Credentials, ServerName, AutoSize, Console, InheritCredentials, ResolutionX, ResolutionY, Port, SeparateWindow, ParentID, OrderBy, Protocol) values " &
+             $"({id}, 'Connection', '{name}', 'about {name}', '{credentials}', '127.0.0.1', 'false', 'false', '{inherit}', '1024', '768', '{port}', '{separate}', 2, {id}, 'RDP')")
+    End Sub
+
+    Private Shared Sub Exec(sql As String)
+        Using connection As New SQLiteConnection(Main.myDataSource)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = sql
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Private Shared Sub PumpUntil(done As Func(Of Boolean))
+        Dim limit As Date = Date.Now.AddSeconds(5)
+        While Not done() And Date.Now < limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        Assert.True(done())
+    End Sub
+
+    ''' <summary>Accepts the next client and returns the user name of its mstshash cookie.</summary>
+    Private Function Accept(ByRef client As TcpClient) As String
+        PumpUntil(Function() server.Pending())
+        client = server.AcceptTcpClient()
+        Dim stream = client.GetStream()
+        stream.ReadTimeout = 5000
+        Dim received As New StringBuilder
+        While Not received.ToString().EndsWith(vbCrLf)
+            received.Append(ChrW(stream.ReadByte()))
+        End While
+        Dim text As String = received.ToString()
+        Return text.Substring(text.IndexOf("Cookie: mstshash=") + 17).TrimEnd()
+    End Function
+
+    Private Shared Function SelectNode(path As String) As TreeNode
+        Main.TreeView1.SelectedPath = path
+        Return Main.TreeView1.SelectedNode
+    End Function
+
+    Private Shared Function TabOf(path As String) As TabPage
+        Return Main.TabControl1.TabPages.Cast(Of TabPage).FirstOrDefault(Function(t) t.Tag = path)
+    End Function
+
+    Private Shared Function WindowOf(path As String) As Form
+        Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TypeOf f Is rdpForm AndAlso f.Tag = path)
+    End Function
+
+    <Fact>
+    Public Sub Job6_ConnectInTab_SendsOwnOrFolderUser_ThumbnailAndIcon5()
+        Dim web As TcpClient = Nothing, db As TcpClient = Nothing
+        Dim node = SelectNode("Connections/Lab/web01")
+        Main.rdpConnect()
+        Assert.Equal("alice", Accept(web))
+        Assert.Equal("web01", TabOf(node.FullPath).Text)
+        Assert.Equal(5, node.ImageIndex)
+        Assert.Equal(1, Main.OverviewImages.Images.Count)
+        Assert.Equal("web01", Main.Overview.Items(0).Text)
+        SelectNode("Connections/Lab/db01")
+        Main.rdpConnect()
+        Assert.Equal("bob", Accept(db))
+        Assert.Equal(2, Main.Overview.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Job7_NewWindowAt800x600_AndSeparateWindowRow()
+        Dim web As TcpClient = Nothing, win As TcpClient = Nothing
+        Dim node = SelectNode("Connections/Lab/web01")
+        cMenuFunctions.X600ToolStripMenuItem()
+        Assert.Equal("alice", Accept(web))
+        Dim window = WindowOf(node.FullPath)
+        Assert.Equal(New Drawing.Size(800, 600), window.Controls(0).Size)
+        Assert.Equal("fullscreen", node.Tag)
+        SelectNode("Connections/Lab/win01")
+        Main.rdpConnect()
+        Assert.Equal("alice", Accept(win))
+        Assert.NotNull(WindowOf("Connections/Lab/win01"))
+        Assert.Null(TabOf("Connections/Lab/win01"))
+        SelectNode("Connections/Lab/win01")
+        cMenuFunctions.DisconnectToolStripMenuItem()
+        SelectNode("Connections/Lab/web01")
+        cMenuFunctions.DisconnectToolStripMenuItem()
+        Assert.Null(WindowOf(node.FullPath))
+    End Sub
+
+    <Fact>
+    Public Sub Job9_ReconnectInSameTab_DisconnectAndDroppedServerCloseTab()
+        Dim first As TcpClient = Nothing, second As TcpClient = Nothing, third As TcpClient = Nothing
+        Dim node = SelectNode("Connections/Lab/web01")
+        Main.rdpConnect()
+        Accept(first)
+        Dim tab = TabOf(node.FullPath)
+        cMenuFunctions.ReconnectToolStripMenuItem()
+        Assert.Equal("alice", Accept(second))
+        Assert.Equal(0, first.GetStream().Read(New Byte(0) {}, 0, 1))
+        PumpUntil(Function() tab.Controls.Count = 1)
+        Assert.Same(tab, TabOf(node.FullPath))
+        second.Close()
+        PumpUntil(Function() TabOf(node.FullPath) Is Nothing)
+        Assert.Equal(4, node.ImageIndex)
+        Assert.Equal(0, Main.Overview.Items.Count)
+        SelectNode(node.FullPath)
+        Main.rdpConnect()
+        Accept(third)
+        cMenuFunctions.DisconnectToolStripMenuItem()
+        Assert.Null(TabOf(node.FullPath))
+        Assert.Equal(0, third.GetStream().Read(New Byte(0) {}, 0, 1))
+        Assert.Equal(4, node.ImageIndex)
+    End Sub
+
+    <Fact>
+    Public Sub RefusedConnection_ClosesTabAndSetsIcon4()
+        Dim node = SelectNode("Connections/Lab/web01")
+        server.Stop()
+        Main.rdpConnect()
+        Assert.NotNull(TabOf(node.FullPath))
+        PumpUntil(Function() TabOf(node.FullPath) Is Nothing)
+        Assert.Equal(4, node.ImageIndex)
+    End Sub
+
+    <Fact>
+    Public Sub Job10_DetachToWindow_ReachedByReconnectAndDisconnect()
+        Dim first As TcpClient = Nothing, second As TcpClient = Nothing
+        Dim node = SelectNode("Connections/Lab/web01")
+        Main.rdpConnect()
+        Accept(first)
+        Dim client = TabOf(node.FullPath).Controls(0)
+        myRdpClient.DetachTab()
+        Dim window = WindowOf(node.FullPath)
+        Assert.Same(window, client.Parent)
+        Assert.Null(TabOf(node.FullPath))
+        SelectNode(node.FullPath)
+        cMenuFunctions.ReconnectToolStripMenuItem()
+        Assert.Equal("alice", Accept(second))
+        PumpUntil(Function() window.Controls.Count = 1 AndAlso window.Controls(0) IsNot client)
+        cMenuFunctions.DisconnectToolStripMenuItem()
+        Assert.True(window.IsDisposed)
+        Assert.Equal(4, node.ImageIndex)
+    End Sub
+
+    <Fact>
+    Public Sub Job11_QuickConnect_WithNoneAndSavedCredential_ThenDisconnect()
+        Dim plain As TcpClient = Nothing, saved As TcpClient = Nothing
+        Main.QuickConnectCredentials.PerformClick()
+        Main.QuickConnectServer.Text = "  "
+        Main.QuickConnect.PerformClick()
+        Assert.Equal(1, Main.TabControl1.TabPages.Count)
+        Main.QuickConnectServer.Text = "127.0.0.1"
+        Main.QuickConnect.PerformClick()
+        Assert.Equal("", Accept(plain))
+        Assert.Equal("*127.0.0.1", Main.TabControl1.SelectedTab.Text)
+        Main.QuickConnectCredentials.SelectedItem = "alice-cred"
+        Main.QuickConnectServer.Text = "localhost"
+        Main.QuickConnect.PerformClick()
+        Assert.Equal("alice", Accept(saved))
+        Assert.Equal("QuickConnect", Main.TabControl1.SelectedTab.Tag)
+        Main.pQuickDisconnect()
+        Assert.Equal(0, saved.GetStream().Read(New Byte(0) {}, 0, 1))
+        Assert.Equal(2, Main.TabControl1.TabPages.Count)
+    End Sub
+End Class
