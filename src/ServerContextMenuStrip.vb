@@ -1,4 +1,7 @@
-' TEMPORARY compile skeleton: replace with the real class.
+''' <summary>
+''' The ContextMenuStrip type that cMenuFunctions.SortAlphabeticalToolStripMenuItem names for OS
+''' major versions below 6.
+''' </summary>
 Public Class ServerContextMenuStrip
     Inherits ContextMenuStrip
 End Class

@@ -201,12 +201,13 @@ Public Class MyTreeView
     End Sub
 
     ''' <summary>
-    ''' The base call raises ItemDrag, so the handler above runs before this DoDragDrop.
+    ''' The base call raises ItemDrag, so the handler above runs before this DoDragDrop. Once that
+    ''' drag has ended no button is down; Mono would then start a drag that drops on the next click.
     ''' </summary>
     Protected Overrides Sub OnItemDrag(ByVal e As System.Windows.Forms.ItemDragEventArgs)
         ' Let the base dispatch the event.  
         MyBase.OnItemDrag(e)
-        DoDragDrop(e.Item, DragDropEffects.Move)
+        If MouseButtons <> MouseButtons.None Then DoDragDrop(e.Item, DragDropEffects.Move)
     End Sub
 
 
@@ -404,13 +405,13 @@ Public Class MyTreeView
 
 
     ''' <summary>
-    ''' &amp;H21 is WM_MOUSEACTIVATE. The node under the cursor is selected before the menu opens,
-    ''' so a right-click acts on the clicked node. Main.TreeView1 is used rather than Me, so this
-    ''' expects to be that control.
+    ''' &amp;H21 is WM_MOUSEACTIVATE and &amp;H7B WM_CONTEXTMENU, the one Mono sends. The node under
+    ''' the cursor is selected before the menu opens, so a right-click acts on the clicked node.
+    ''' Main.TreeView1 is used rather than Me, so this expects to be that control.
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         Select Case m.Msg
-            Case CInt(&H21)
+            Case CInt(&H21), CInt(&H7B)
                 Dim TreePos As System.Drawing.Point
                 With Main.TreeView1
                     TreePos = .PointToClient(System.Windows.Forms.Cursor.Position)

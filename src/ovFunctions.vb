@@ -81,7 +81,8 @@ Public Class ovFunctions
         'remove and add new overview according to tab order
         For Each myTabpage In Main.TabControl1.TabPages
             If myTabpage.Text <> "Overview" Then
-                For Each myitem In Main.Overview.Items
+                ' A copy is walked: under Mono the loop would meet the item moved to the end again.
+                For Each myitem In Main.Overview.Items.Cast(Of ListViewItem).ToArray()
                     If myTabpage.Text = myitem.Text Then
                         Main.Overview.Items.Remove(myitem)
                         Main.Overview.Items.Add(myitem)

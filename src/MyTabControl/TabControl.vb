@@ -204,7 +204,9 @@ Public Class TabControl
         Dim tp As TabPage = HoverTab()
         If tp IsNot Nothing Then
             If Not (rec.Contains(e.X, e.Y)) Then
-                DoDragDrop(tp, DragDropEffects.All)
+                ' Only Move is offered: Mono hands GiveFeedback the first effect offered, not the
+                ' one DragOver sets, and Copy would show as refused.
+                DoDragDrop(tp, DragDropEffects.Move)
             End If
         End If
 
@@ -254,13 +256,15 @@ Public Class TabControl
     End Function
 
     ''' <summary>
-    ''' After swapping the two pages, the overview is re-indexed to follow the new tab order.
+    ''' After swapping the two pages, the overview is re-indexed to follow the new tab order. Each
+    ''' page is taken out and put in at the other's index: Mono's TabPages(i) = page removes the page
+    ''' that was at i.
     ''' </summary>
     Private Sub SwapTabPages(tp1 As TabPage, tp2 As TabPage)
         Dim Index1 As Integer = TabPages.IndexOf(tp1)
         Dim Index2 As Integer = TabPages.IndexOf(tp2)
-        TabPages(Index1) = tp2
-        TabPages(Index2) = tp1
+        TabPages.Remove(tp1) : TabPages.Insert(Index2, tp1)
+        TabPages.Remove(tp2) : TabPages.Insert(Index1, tp2)
 
         ovFunctions.ovReIndex()
     End Sub
