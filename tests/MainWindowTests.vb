@@ -1,0 +1,88 @@
+Imports System.Data.SQLite
+
+''' <summary>Jobs 12, 13 and 21: search, Program Defaults, the pinned tree panel and the info bar.</summary>
+Public Class MainWindowTests
+    Private Shared Sub LoadTree(sql As String)
+        Using connection As New SQLiteConnection(Main.myDataSource)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = sql
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        Main.TreeView1.Nodes.Clear()
+        Main.TreeView1.Nodes.Add("Credentials", "Credentials", 2, 2)
+        TreeViewLoad.CredentialsLoadSQL()
+        TreeViewLoad.ConnectionsLoadSQL()
+    End Sub
+
+    <Fact>
+    Public Sub Job12_Search_FindsByNameOrServerWithTreePath()
+        NewDataFolder()
+        LoadTree("insert into Connections (id, Type, Name, Description, Credentials, ServerName, ParentID, OrderBy) values " &
+                 "(2, 'Folder', 'Lab', '', '00000000-0000-0000-0000-000000000000', null, 1, 0), " &
+                 "(3, 'Connection', 'web01', '', '00000000-0000-0000-0000-000000000000', 'web.lan', 2, 0), " &
+                 "(4, 'Connection', 'mail', '', '00000000-0000-0000-0000-000000000000', 'smtp.lan', 1, 1)")
+        For Each search In {"eb0", "smtp"}
+            Main.SearchTextBox.Text = search
+            Main.SearchButton.PerformClick()
+            Dim results = Application.OpenForms.OfType(Of SearchResults).Last()
+            Dim row = results.Results.Rows(0)
+            Assert.Equal(If(search = "eb0", "Connections/Lab/web01", "Connections/mail"), row.Cells(2).Value.ToString().Replace(Main.TreeView1.PathSeparator, "/"))
+            results.Dispose()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Job13_ProgramDefaults_SaveComesBackAndMovesDatabase()
+        Dim oldFolder = NewDataFolder()
+        Dim newFolder = Path.Combine(Path.GetTempPath(), "mrdmove-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(newFolder)
+        Dim defaults = MyRemoteDesktop.My.MyProject.Forms.Defaults
+        defaults.Show()
+        defaults.RdpPort.Text = "3390"
+        defaults.audio.SelectedIndex = 1
+        defaults.XonTABS.Checked = True
+        defaults.XMLPathDir.Text = newFolder
+        defaults.OK.PerformClick()
+        Assert.Equal("3390", MyRemoteDesktop.My.MyConfig.Default.RDPPort)
+        Assert.Equal(TabDrawMode.OwnerDrawFixed, Main.TabControl1.DrawMode)
+        Assert.True(File.Exists(Path.Combine(newFolder, "mrd.db")))
+        Assert.False(File.Exists(oldFolder & "mrd.db"))
+
+        defaults = MyRemoteDesktop.My.MyProject.Forms.Defaults
+        defaults.Show()
+        Assert.Equal(1, defaults.audio.SelectedIndex)
+        defaults.XonTABS.Checked = False
+        defaults.OK.PerformClick()
+    End Sub
+
+    ''' <summary>The pin button's own handler: PerformClick needs the window shown, and showing it starts the whole program.</summary>
+    Private Shared Sub ClickPin()
+        GetType(MyRemoteDesktop.Main).GetMethod("btnPin_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main, {Nothing, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub Job21_PinCollapsesAndRestoresTree_InfoBarShowsDescription()
+        NewDataFolder()
+        LoadTree("")
+        Dim width As Integer = Main.Panel1.Width
+        ClickPin()
+        Assert.Equal(22, Main.Panel1.Width)
+        Assert.Equal("true", MyRemoteDesktop.My.MyConfig.Default.ConnectionsPinned)
+        ClickPin()
+        Assert.Equal(width, Main.Panel1.Width)
+        Assert.Equal("false", MyRemoteDesktop.My.MyConfig.Default.ConnectionsPinned)
+
+        Main.TreeView1.SelectedPath = "Connections"
+        CType(Main.TreeView1.SelectedNode, MyRemoteDesktop.TreeNode).Description = "the root"
+        Dim page As New TabPage("Connections") With {.Tag = "Connections"}
+        page.Controls.Add(New Label())
+        Main.TabControl1.TabPages.Add(page)
+        Main.TabControl1.SelectedTab = page
+        Main.InfoCheckbox.Checked = True
+        Assert.Equal("the root", Main.InfoLabel.Text)
+        Main.InfoCheckbox.Checked = False
+        page.Dispose()
+    End Sub
+End Class
