@@ -80,6 +80,7 @@ Public Class MainWindowTests
         page.Controls.Add(New Label())
         Main.TabControl1.TabPages.Add(page)
         Main.TabControl1.SelectedTab = page
+        Main.InfoCheckbox.Checked = False
         Main.InfoCheckbox.Checked = True
         Assert.Equal("the root", Main.InfoLabel.Text)
         Main.InfoCheckbox.Checked = False
