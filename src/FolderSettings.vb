@@ -9,7 +9,7 @@ Public Class FolderSettings
     ''' With Tag "new" the name and credentials the caller set stay. With any other Tag the selected
     ''' node's row fills the form.
     ''' </summary>
-    Private Sub FolderSettings_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Protected Overridable Sub FolderSettings_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Main.Enabled = False
         SetDesktopLocation(CInt(Main.Location.X + Main.Size.Width / 4), CInt(Main.Location.Y + Main.Size.Height / 4))
         Dim credential As String = Credentials.Text
@@ -31,7 +31,7 @@ Public Class FolderSettings
     ''' With Tag "new" adds a folder under the selected folder (the selected connection's folder when
     ''' a connection is selected). Otherwise saves the selected node's row and node.
     ''' </summary>
-    Friend Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK.Click
+    Friend Overridable Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK.Click
         Dim node As TreeNode = Main.TreeView1.SelectedNode
         If Tag = "new" Then
             If node.Type = "Connection" Then node = node.Parent
