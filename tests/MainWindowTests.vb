@@ -1,15 +1,7 @@
-Imports System.Data.SQLite
-
 ''' <summary>Jobs 12, 13 and 21: search, Program Defaults, the pinned tree panel and the info bar.</summary>
 Public Class MainWindowTests
     Private Shared Sub LoadTree(sql As String)
-        Using connection As New SQLiteConnection(Main.myDataSource)
-            connection.Open()
-            Using command = connection.CreateCommand()
-                command.CommandText = sql
-                command.ExecuteNonQuery()
-            End Using
-        End Using
+        If sql <> "" Then Exec(sql)
         Main.TreeView1.Nodes.Clear()
         Main.TreeView1.Nodes.Add("Credentials", "Credentials", 2, 2)
         TreeViewLoad.CredentialsLoadSQL()

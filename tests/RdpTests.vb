@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
@@ -43,16 +42,6 @@ Public Class RdpTests
     Private Sub AddConnection(id As Integer, name As String, credentials As String, inherit As String, separate As String)
         Exec("insert into Connections (id, Type, Name, Description, Credentials, ServerName, AutoSize, Console, InheritCredentials, ResolutionX, ResolutionY, Port, SeparateWindow, ParentID, OrderBy, Protocol) values " &
              $"({id}, 'Connection', '{name}', 'about {name}', '{credentials}', '127.0.0.1', 'false', 'false', '{inherit}', '1024', '768', '{port}', '{separate}', 2, {id}, 'RDP')")
-    End Sub
-
-    Private Shared Sub Exec(sql As String)
-        Using connection As New SQLiteConnection(Main.myDataSource)
-            connection.Open()
-            Using command = connection.CreateCommand()
-                command.CommandText = sql
-                command.ExecuteNonQuery()
-            End Using
-        End Using
     End Sub
 
     Private Shared Sub PumpUntil(done As Func(Of Boolean))

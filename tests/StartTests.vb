@@ -1,5 +1,3 @@
-Imports System.Data.SQLite
-
 ''' <summary>Job 1: a new or older mrd.db at start, and the saved settings.</summary>
 Public Class StartTests
     <Fact>
@@ -15,14 +13,8 @@ Public Class StartTests
     <Fact>
     Public Sub OlderDatabase_GetsPuttyAndGatewayColumns()
         NewDataFolder(False)
-        Using connection As New SQLiteConnection(Main.myDataSource)
-            connection.Open()
-            Using command = connection.CreateCommand()
-                command.CommandText = "CREATE TABLE Credentials (id integer PRIMARY KEY NOT NULL, Name text NOT NULL, Guid text, UseSSH text, SSHSettings text, Description text, UserName text, Password text, Domain text, PasswordPrompt text, ParentID integer NOT NULL, Sorted text, OrderBy integer);" &
-                    "CREATE TABLE Connections (id integer PRIMARY KEY NOT NULL, Type text NOT NULL, Name text NOT NULL, Description text, Credentials text, Sorted text, ServerName text, ParentID integer, OrderBy integer);"
-                command.ExecuteNonQuery()
-            End Using
-        End Using
+        Exec("CREATE TABLE Credentials (id integer PRIMARY KEY NOT NULL, Name text NOT NULL, Guid text, UseSSH text, SSHSettings text, Description text, UserName text, Password text, Domain text, PasswordPrompt text, ParentID integer NOT NULL, Sorted text, OrderBy integer);" &
+                    "CREATE TABLE Connections (id integer PRIMARY KEY NOT NULL, Type text NOT NULL, Name text NOT NULL, Description text, Credentials text, Sorted text, ServerName text, ParentID integer, OrderBy integer);")
         dbFunctions.CheckPuttyDB()
         dbFunctions.CheckRDPGatewayDB()
         Dim conns = Query("select * from Connections")

@@ -21,6 +21,16 @@ Public Module TestDb
         Return folder
     End Function
 
+    Public Sub Exec(sql As String)
+        Using connection As New SQLiteConnection(Main.myDataSource)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = sql
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
     Public Function Query(sql As String) As DataTable
         Using connection As New SQLiteConnection(Main.myDataSource)
             connection.Open()

@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 Imports System.Reflection
 
 ''' <summary>Jobs 8, 14 and 20: the tree's right-click menu, sorting, dragging nodes and tabs, copying a server's name and address.</summary>
@@ -6,18 +5,12 @@ Public Class TreeTests
     ''' <summary>Connections/Servers holds zeta, alpha, mike; Connections/Lab holds alpha, beta; one credential.</summary>
     Private Shared Sub LoadTree()
         NewDataFolder()
-        Using connection As New SQLiteConnection(Main.myDataSource)
-            connection.Open()
-            Using command = connection.CreateCommand()
-                command.CommandText = "insert into Connections (id, Type, Name, Description, Credentials, ServerName, ParentID, OrderBy) values " &
+        Exec("insert into Connections (id, Type, Name, Description, Credentials, ServerName, ParentID, OrderBy) values " &
                     "(2, 'Folder', 'Servers', '', '00000000-0000-0000-0000-000000000000', null, 1, 0), (3, 'Folder', 'Lab', '', '00000000-0000-0000-0000-000000000000', null, 1, 1), " &
                     "(4, 'Connection', 'zeta', '', '00000000-0000-0000-0000-000000000000', 'localhost', 2, 0), (5, 'Connection', 'alpha', '', '00000000-0000-0000-0000-000000000000', '127.0.0.1', 2, 1), " &
                     "(6, 'Connection', 'mike', '', '00000000-0000-0000-0000-000000000000', 'localhost', 2, 2), (7, 'Connection', 'alpha', '', '00000000-0000-0000-0000-000000000000', 'localhost', 3, 0), " &
                     "(8, 'Connection', 'beta', '', '00000000-0000-0000-0000-000000000000', 'localhost', 3, 1);" &
-                    "insert into Credentials (id, Name, ParentID, OrderBy) values (2, 'admin', 1, 0)"
-                command.ExecuteNonQuery()
-            End Using
-        End Using
+                    "insert into Credentials (id, Name, ParentID, OrderBy) values (2, 'admin', 1, 0)")
         TreeViewLoad.CredentialsLoadSQL()
         TreeViewLoad.ConnectionsLoadSQL()
     End Sub
