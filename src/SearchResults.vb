@@ -45,7 +45,10 @@ Public Class SearchResults
         ResizeGrid(Results, Results.Width)
 
         Me.SetDesktopLocation(Main.Location.X + Main.Size.Width / 4, Main.Location.Y + Main.Size.Height / 9)
-        myWidth = Results.Columns.GetColumnsWidth(DataGridViewElementStates.Visible)
+        ' Sized and summed here: under Mono AllCells columns size only once painted, and
+        ' GetColumnsWidth(Visible) gives 0.
+        Results.AutoResizeColumns()
+        myWidth = Results.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Sum(Function(c) c.Width)
         Me.Width = myWidth + (Me.Width - Results.ClientRectangle.Width) * 1.4
         myHeight = Results.Rows.GetRowsHeight(DataGridViewElementStates.Visible) + Label1.Height + 10
         myMaxHeight = myHeight + (Me.Height - Me.ClientRectangle.Height) * 1.6
