@@ -100,6 +100,7 @@ Partial Class TSsessions
         Me.UserName.ReadOnly = True
         Me.UserName.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.UserName.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
+        Me.UserName.Width = 100
         '
         'HostName
         '
@@ -139,6 +140,7 @@ Partial Class TSsessions
         Me.SessionID.ReadOnly = True
         Me.SessionID.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.SessionID.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
+        Me.SessionID.Width = 100
         '
         'State
         '
@@ -148,6 +150,7 @@ Partial Class TSsessions
         Me.State.ReadOnly = True
         Me.State.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.State.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
+        Me.State.Width = 100
         '
         'Type
         '
@@ -157,6 +160,7 @@ Partial Class TSsessions
         Me.Type.ReadOnly = True
         Me.Type.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.Type.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
+        Me.Type.Width = 100
         '
         'WhoContextMenu
         '

@@ -1,0 +1,88 @@
+Imports System.Data.SQLite
+Imports System.Linq
+
+''' <summary>Jobs 15 and 16: terminal-server sessions, read from the wtsapi32 stand-in's files.</summary>
+Public Class SessionsTests
+    Private Shared ReadOnly Sessions As String = String.Join(vbLf, {"0,Services,Disconnected,,", "1,Console,Active,alice,ALICE-PC", "2,RDP-Tcp#4,Disconnected,bob,", "65536,RDP-Tcp,Listen,,", ""})
+
+    ''' <summary>Writes the server's sessions file in a fresh folder that the stand-in reads.</summary>
+    Private Shared Function SessionsFile(server As String) As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "mrdwts-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Environment.SetEnvironmentVariable("WTS_SESSIONS_DIR", folder)
+        File.WriteAllText(Path.Combine(folder, server), Sessions)
+        Return Path.Combine(folder, server)
+    End Function
+
+    <Fact>
+    Public Sub Who_OnConnectionNode_ListsUsersSessionsAndRefreshReadsAgain()
+        NewDataFolder()
+        Dim sessionsPath = SessionsFile("srv15")
+        Using connection As New SQLiteConnection(Main.myDataSource)
+            connection.Open()
+            Using command = connection.CreateCommand()
+                command.CommandText = "insert into Connections (Type, Name, Description, Credentials, ServerName, InheritCredentials, ParentID) values ('Connection', 'one', '', '00000000-0000-0000-0000-000000000000', 'srv15', 'false', 1)"
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim node As New MyRemoteDesktop.TreeNode With {.ID = 2, .ParentID = 1}
+        Main.TreeView1.Nodes.Add(node)
+        Main.TreeView1.SelectedNode = node
+
+        cMenuFunctions.WhoToolStripMenuItem()
+        Dim window = Application.OpenForms.OfType(Of TSsessions).Last()
+        Try
+            Assert.Equal("Terminal Server Sessions on srv15", window.Text)
+            Dim rows = window.tsGrid.Rows
+            Assert.Equal(2, rows.Count)
+            Assert.Equal({"alice", "ALICE-PC", "1", "Active"}, {rows(0).Cells("UserName").Value, rows(0).Cells("HostName").Value, CStr(rows(0).Cells("SessionID").Value), rows(0).Cells("State").Value})
+            Assert.Equal({"bob", "2", "Disconnected"}, {rows(1).Cells("UserName").Value, CStr(rows(1).Cells("SessionID").Value), rows(1).Cells("State").Value})
+
+            File.AppendAllText(sessionsPath, "3,RDP-Tcp#5,Active,carol,CAROL-PC" & vbLf)
+            window.Refresh.PerformClick()
+            Assert.Equal(3, window.tsGrid.Rows.Count)
+            Assert.Equal("carol", window.tsGrid.Rows(2).Cells("UserName").Value)
+        Finally
+            window.Dispose()
+            Main.TreeView1.Nodes.Remove(node)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LogoffMenuItem_LogsTheSessionOffOnTheTabsServer()
+        NewDataFolder()
+        Dim sessionsPath = SessionsFile("srv16")
+        Dim tab As New TabPage("srv16")
+        tab.Controls.Add(New myRdpClient With {.Server = "srv16", .CredGuid = "00000000-0000-0000-0000-000000000000"})
+        Main.TabControl1.TabPages.Add(tab)
+        Main.TabControl1.SelectedTab = tab
+        Try
+            Dim item As New LogoffMenuItem With {.Text = "2:bob"}
+            item.PerformClick()
+            Dim lines = File.ReadAllLines(sessionsPath)
+            Assert.DoesNotContain(lines, Function(l) l.Contains("bob"))
+            Assert.Equal(3, lines.Length)
+        Finally
+            Main.TabControl1.TabPages.Remove(tab)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ServerWithNoSessionsFile_ShowsUnableToEnumerateAndListsNothing()
+        SessionsFile("srv17")
+        ' The message box is modal: a timer running inside its loop closes it.
+        Dim boxes As Integer = 0
+        Dim closer As New Timer With {.Interval = 50}
+        AddHandler closer.Tick, Sub()
+                                    For Each box In Application.OpenForms.OfType(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                        boxes += 1
+                                        box.Close()
+                                    Next
+                                End Sub
+        closer.Start()
+        Dim sessions = New TS.RDPUtility().GetServerSessions("nosuchserver")
+        closer.Dispose()
+        Assert.Null(sessions)
+        Assert.Equal(1, boxes)
+    End Sub
+End Class
