@@ -119,32 +119,14 @@ Public Class ConnectPutty
     ''' user name and password of its credentials, its own or its folder's.
     ''' </summary>
     Private Function GetPlinkArguments(node As TreeNode, ByRef description As String) As String
-        Dim protocol As String = "", server As String = "", port As String = "", session As String = "", credentials As String = ""
-        Dim cn As New SQLite.SQLiteConnection
-        cn.ConnectionString = Main.myDataSource
-        cn.Open()
-        Dim cmd As SQLite.SQLiteCommand = cn.CreateCommand
-        cmd.CommandText = "select * from connections where id=@id"
-        cmd.Parameters.AddWithValue("@id", CStr(node.ID))
-        Dim reader As SQLite.SQLiteDataReader = cmd.ExecuteReader
-        While reader.Read
-            protocol = reader("Protocol").ToString
-            server = reader("ServerName").ToString
-            port = reader("Port").ToString
-            session = reader("PuttySession").ToString
-            description = reader("Description").ToString
-            credentials = reader("Credentials").ToString
-            If reader("InheritCredentials").ToString = "true" Then
-                Dim cmd_parentid As SQLite.SQLiteCommand = cn.CreateCommand
-                cmd_parentid.CommandText = "select credentials from connections where id=@parentid"
-                cmd_parentid.Parameters.AddWithValue("@parentid", CStr(node.ParentID))
-                credentials = Convert.ToString(cmd_parentid.ExecuteScalar())
-                cmd_parentid.Dispose()
-            End If
-        End While
-        reader.Close()
-        cmd.Dispose()
-        cn.Close()
+        Dim row As DataRow = ConnectionSettings.GetTable("select * from connections where id=@id", New Dictionary(Of String, Object) From {{"@id", CStr(node.ID)}}).Rows(0)
+        Dim protocol As String = row("Protocol").ToString, server As String = row("ServerName").ToString
+        Dim port As String = row("Port").ToString, session As String = row("PuttySession").ToString
+        Dim credentials As String = row("Credentials").ToString
+        description = row("Description").ToString
+        If row("InheritCredentials").ToString = "true" Then
+            credentials = Convert.ToString(ConnectionSettings.RunSql("select credentials from connections where id=@parentid", New Dictionary(Of String, Object) From {{"@parentid", CStr(node.ParentID)}}))
+        End If
 
         Dim name As String = "", username As String = "", password As String = "", domain As String = ""
         Dim usessh As String = "", sshsettings As String = "", gwhost As String = "", gwuser As String = "", gwpassword As String = "", gwdomain As String = "", usegw As String = ""
@@ -168,17 +150,12 @@ Public Class ConnectPutty
             Case Else
                 arguments = "-raw"
         End Select
-        If session <> "" Then arguments += " -load " + Quote(session)
-        If port <> "" Then arguments += " -P " + Quote(port)
-        If username <> "" Then arguments += " -l " + Quote(username)
+        If session <> "" Then arguments += " -load " + SSH.QuoteArgument(session)
+        If port <> "" Then arguments += " -P " + SSH.QuoteArgument(port)
+        If username <> "" Then arguments += " -l " + SSH.QuoteArgument(username)
         ' plink refuses -pw for protocols other than SSH.
-        If password <> "" And protocol.StartsWith("SSH") Then arguments += " -pw " + Quote(password)
-        Return arguments + " " + Quote(server)
-    End Function
-
-    Private Shared Function Quote(ByVal value As String) As String
-        Dim escaped As String = Regex.Replace(value, "(\\*)""", "$1$1\""")
-        Return """" + Regex.Replace(escaped, "(\\+)$", "$1$1") + """"
+        If password <> "" And protocol.StartsWith("SSH") Then arguments += " -pw " + SSH.QuoteArgument(password)
+        Return arguments + " " + SSH.QuoteArgument(server)
     End Function
 
     Private Sub AddTerminal(page As TabPage)

@@ -1,5 +1,3 @@
-Imports System.Data.SQLite
-
 Partial Public Class ConnectionSettings
     ''' <summary>
     ''' Reads the credential row with this Guid. Passwords come back as stored (encrypted); the
@@ -8,27 +6,19 @@ Partial Public Class ConnectionSettings
     Public Shared Sub GetCredentials(ByVal guid As String, ByRef name As String, ByRef username As String, ByRef password As String, ByRef domain As String, ByRef usessh As String, ByRef sshsettings As String, ByRef gatewayhost As String, ByRef gatewayuser As String, ByRef gatewaypassword As String, ByRef gatewaydomain As String, ByRef usegateway As String)
         name = "" : username = "" : password = "" : domain = "" : usessh = "" : sshsettings = ""
         gatewayhost = "" : gatewayuser = "" : gatewaypassword = "" : gatewaydomain = "" : usegateway = ""
-        Using cn As New SQLiteConnection(Main.myDataSource)
-            cn.Open()
-            Using cmd As SQLiteCommand = cn.CreateCommand()
-                cmd.CommandText = "select * from Credentials where Guid=@Guid"
-                cmd.Parameters.AddWithValue("@Guid", guid)
-                Using reader As SQLiteDataReader = cmd.ExecuteReader()
-                    If reader.Read() Then
-                        name = reader("Name").ToString
-                        username = reader("UserName").ToString
-                        password = reader("Password").ToString
-                        domain = reader("Domain").ToString
-                        usessh = reader("UseSSH").ToString
-                        sshsettings = reader("SSHSettings").ToString
-                        gatewayhost = reader("GatewayHostname").ToString
-                        gatewayuser = reader("GatewayUsername").ToString
-                        gatewaypassword = reader("GatewayPassword").ToString
-                        gatewaydomain = reader("GatewayDomain").ToString
-                        usegateway = reader("UseGateway").ToString
-                    End If
-                End Using
-            End Using
-        End Using
+        Dim rows As DataRowCollection = GetTable("select * from Credentials where Guid=@Guid", New Dictionary(Of String, Object) From {{"@Guid", guid}}).Rows
+        If rows.Count = 0 Then Exit Sub
+        Dim row As DataRow = rows(0)
+        name = row("Name").ToString
+        username = row("UserName").ToString
+        password = row("Password").ToString
+        domain = row("Domain").ToString
+        usessh = row("UseSSH").ToString
+        sshsettings = row("SSHSettings").ToString
+        gatewayhost = row("GatewayHostname").ToString
+        gatewayuser = row("GatewayUsername").ToString
+        gatewaypassword = row("GatewayPassword").ToString
+        gatewaydomain = row("GatewayDomain").ToString
+        usegateway = row("UseGateway").ToString
     End Sub
 End Class

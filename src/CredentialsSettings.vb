@@ -1,5 +1,3 @@
-Imports System.Data.SQLite
-
 ''' <summary>
 ''' Adds (Tag "new") or edits one credential row and its tree node. Password and GatewayPassword are
 ''' stored encrypted with the arguments ConnectRDP.GetCredentials decrypts them with; SSHSettingsTemp
@@ -16,64 +14,42 @@ Public Class CredentialsSettings
             Exit Sub
         End If
         credNode = Main.TreeView1.SelectedNode
-        Using cn As New SQLiteConnection(Main.myDataSource)
-            cn.Open()
-            Using cmd As SQLiteCommand = cn.CreateCommand()
-                cmd.CommandText = "select * from Credentials where id=@id"
-                cmd.Parameters.AddWithValue("@id", credNode.ID)
-                Using reader As SQLiteDataReader = cmd.ExecuteReader()
-                    If reader.Read() Then
-                        CredName.Text = reader("Name").ToString
-                        Description.Text = reader("Description").ToString
-                        UserName.Text = reader("UserName").ToString
-                        Password.Text = DecryptPassword(reader("Password").ToString)
-                        Domain.Text = reader("Domain").ToString
-                        PasswordPrompt.Checked = (reader("PasswordPrompt").ToString = "true")
-                        UseSSH.Checked = (reader("UseSSH").ToString = "true")
-                        SSHSettingsTemp = reader("SSHSettings").ToString
-                        UseGateway.Checked = (reader("UseGateway").ToString = "true")
-                        GatewayHostname.Text = reader("GatewayHostname").ToString
-                        GatewayUsername.Text = reader("GatewayUsername").ToString
-                        GatewayPassword.Text = DecryptPassword(reader("GatewayPassword").ToString)
-                        GatewayDomain.Text = reader("GatewayDomain").ToString
-                    End If
-                End Using
-            End Using
-        End Using
+        Dim rows As DataRowCollection = ConnectionSettings.GetTable("select * from Credentials where id=@id", New Dictionary(Of String, Object) From {{"@id", credNode.ID}}).Rows
+        If rows.Count = 0 Then Exit Sub
+        Dim row As DataRow = rows(0)
+        CredName.Text = row("Name").ToString
+        Description.Text = row("Description").ToString
+        UserName.Text = row("UserName").ToString
+        Password.Text = DecryptPassword(row("Password").ToString)
+        Domain.Text = row("Domain").ToString
+        PasswordPrompt.Checked = (row("PasswordPrompt").ToString = "true")
+        UseSSH.Checked = (row("UseSSH").ToString = "true")
+        SSHSettingsTemp = row("SSHSettings").ToString
+        UseGateway.Checked = (row("UseGateway").ToString = "true")
+        GatewayHostname.Text = row("GatewayHostname").ToString
+        GatewayUsername.Text = row("GatewayUsername").ToString
+        GatewayPassword.Text = DecryptPassword(row("GatewayPassword").ToString)
+        GatewayDomain.Text = row("GatewayDomain").ToString
     End Sub
 
     Private Sub OK_Click(sender As Object, e As EventArgs) Handles OK.Click
+        Dim values As New Dictionary(Of String, Object) From {
+            {"@Name", CredName.Text}, {"@Description", Description.Text}, {"@UserName", UserName.Text},
+            {"@Password", EncryptPassword(Password.Text)}, {"@Domain", Domain.Text}, {"@PasswordPrompt", PasswordPrompt.Checked.ToString.ToLower},
+            {"@UseSSH", UseSSH.Checked.ToString.ToLower}, {"@SSHSettings", If(SSHSettingsTemp, "")}, {"@UseGateway", UseGateway.Checked.ToString.ToLower},
+            {"@GatewayHostname", GatewayHostname.Text}, {"@GatewayUsername", GatewayUsername.Text},
+            {"@GatewayPassword", EncryptPassword(GatewayPassword.Text)}, {"@GatewayDomain", GatewayDomain.Text}}
         Dim id As Long
-        Using cn As New SQLiteConnection(Main.myDataSource)
-            cn.Open()
-            Using cmd As SQLiteCommand = cn.CreateCommand()
-                If Me.Tag = "new" Then
-                    ' New credentials go under the Credentials root (id 1), after its other children.
-                    cmd.CommandText = "insert into Credentials (Name, Guid, ParentID, Sorted, OrderBy, Description, UserName, Password, Domain, PasswordPrompt, UseSSH, SSHSettings, UseGateway, GatewayHostname, GatewayUsername, GatewayPassword, GatewayDomain) " &
-                        "values (@Name, @Guid, 1, '', (select count(*) from Credentials where ParentID=1), @Description, @UserName, @Password, @Domain, @PasswordPrompt, @UseSSH, @SSHSettings, @UseGateway, @GatewayHostname, @GatewayUsername, @GatewayPassword, @GatewayDomain)"
-                    cmd.Parameters.AddWithValue("@Guid", Guid.NewGuid().ToString())
-                Else
-                    cmd.CommandText = "update Credentials set Name=@Name, Description=@Description, UserName=@UserName, Password=@Password, Domain=@Domain, PasswordPrompt=@PasswordPrompt, UseSSH=@UseSSH, SSHSettings=@SSHSettings, " &
-                        "UseGateway=@UseGateway, GatewayHostname=@GatewayHostname, GatewayUsername=@GatewayUsername, GatewayPassword=@GatewayPassword, GatewayDomain=@GatewayDomain where id=@id"
-                    cmd.Parameters.AddWithValue("@id", credNode.ID)
-                End If
-                cmd.Parameters.AddWithValue("@Name", CredName.Text)
-                cmd.Parameters.AddWithValue("@Description", Description.Text)
-                cmd.Parameters.AddWithValue("@UserName", UserName.Text)
-                cmd.Parameters.AddWithValue("@Password", EncryptPassword(Password.Text))
-                cmd.Parameters.AddWithValue("@Domain", Domain.Text)
-                cmd.Parameters.AddWithValue("@PasswordPrompt", PasswordPrompt.Checked.ToString.ToLower)
-                cmd.Parameters.AddWithValue("@UseSSH", UseSSH.Checked.ToString.ToLower)
-                cmd.Parameters.AddWithValue("@SSHSettings", If(SSHSettingsTemp, ""))
-                cmd.Parameters.AddWithValue("@UseGateway", UseGateway.Checked.ToString.ToLower)
-                cmd.Parameters.AddWithValue("@GatewayHostname", GatewayHostname.Text)
-                cmd.Parameters.AddWithValue("@GatewayUsername", GatewayUsername.Text)
-                cmd.Parameters.AddWithValue("@GatewayPassword", EncryptPassword(GatewayPassword.Text))
-                cmd.Parameters.AddWithValue("@GatewayDomain", GatewayDomain.Text)
-                cmd.ExecuteNonQuery()
-                id = cn.LastInsertRowId
-            End Using
-        End Using
+        If Me.Tag = "new" Then
+            ' New credentials go under the Credentials root (id 1), after its other children.
+            values.Add("@Guid", Guid.NewGuid().ToString())
+            id = CLng(ConnectionSettings.RunSql("insert into Credentials (Name, Guid, ParentID, Sorted, OrderBy, Description, UserName, Password, Domain, PasswordPrompt, UseSSH, SSHSettings, UseGateway, GatewayHostname, GatewayUsername, GatewayPassword, GatewayDomain) " &
+                "values (@Name, @Guid, 1, '', (select count(*) from Credentials where ParentID=1), @Description, @UserName, @Password, @Domain, @PasswordPrompt, @UseSSH, @SSHSettings, @UseGateway, @GatewayHostname, @GatewayUsername, @GatewayPassword, @GatewayDomain); select last_insert_rowid()", values))
+        Else
+            values.Add("@id", credNode.ID)
+            ConnectionSettings.RunSql("update Credentials set Name=@Name, Description=@Description, UserName=@UserName, Password=@Password, Domain=@Domain, PasswordPrompt=@PasswordPrompt, UseSSH=@UseSSH, SSHSettings=@SSHSettings, " &
+                "UseGateway=@UseGateway, GatewayHostname=@GatewayHostname, GatewayUsername=@GatewayUsername, GatewayPassword=@GatewayPassword, GatewayDomain=@GatewayDomain where id=@id", values)
+        End If
         If Me.Tag = "new" Then
             Dim node As New TreeNode(CredName.Text, 2, 2)
             node.Type = "Credentials"
@@ -98,14 +74,7 @@ Public Class CredentialsSettings
     ''' <summary>Removes the selected credential's row and node.</summary>
     Public Sub DeleteCredentials()
         Dim node As TreeNode = Main.TreeView1.SelectedNode
-        Using cn As New SQLiteConnection(Main.myDataSource)
-            cn.Open()
-            Using cmd As SQLiteCommand = cn.CreateCommand()
-                cmd.CommandText = "delete from Credentials where id=@id"
-                cmd.Parameters.AddWithValue("@id", node.ID)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        ConnectionSettings.RunSql("delete from Credentials where id=@id", New Dictionary(Of String, Object) From {{"@id", node.ID}})
         node.Remove()
     End Sub
 

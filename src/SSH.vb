@@ -61,7 +61,7 @@ Public Class SSH
 
     End Sub
 
-    Private Shared Function QuoteArgument(ByVal value As String) As String
+    Friend Shared Function QuoteArgument(ByVal value As String) As String
         If value Is Nothing Then value = ""
         Dim escaped As String = Regex.Replace(value, "(\\*)""", "$1$1\""")
         Return """" + Regex.Replace(escaped, "(\\+)$", "$1$1") + """"
