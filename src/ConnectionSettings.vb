@@ -35,7 +35,8 @@ Public Class ConnectionSettings
             Next
             SeparateWindowFalse.Checked = Not SeparateWindowTrue.Checked
             Resolution.SelectedIndex = Resolution.FindStringExact(row("ResolutionX").ToString & " x " & row("ResolutionY").ToString)
-            Audio.SelectedIndex = Array.IndexOf(AudioValues, row("Audio").ToString)
+            ' The older "true" and "false" values are items 0 and 2, as the New Connection defaults map them.
+            Audio.SelectedIndex = Array.IndexOf(AudioValues, row("Audio").ToString.Replace("true", "0").Replace("false", "2"))
             Colors.SelectedIndex = Array.IndexOf(ColorValues, row("Colors").ToString)
             If IsNumeric(row("Keyboard")) Then Keyboard.SelectedIndex = CInt(row("Keyboard"))
             credential = CredentialName(row("Credentials").ToString)
@@ -111,10 +112,11 @@ Public Class ConnectionSettings
             {"Themes", Themes}, {"BitmapCaching", BitmapCaching}}
     End Function
 
-    ''' <summary>Removes the node's row, every row below it, and the node.</summary>
+    ''' <summary>Removes the node's row, every row below it, and the node: in Credentials for credential nodes, else in Connections.</summary>
     Public Shared Sub DeleteConnection(node As TreeNode)
-        RunSql("with recursive below(id) as (select @id union select Connections.id from Connections join below on Connections.ParentID = below.id) " &
-               "delete from Connections where id in below", New Dictionary(Of String, Object) From {{"@id", node.ID}})
+        Dim table As String = If(node.Type = "Credentials" OrElse node.Type = "CredentialsRoot", "Credentials", "Connections")
+        RunSql("with recursive below(id) as (select @id union select " & table & ".id from " & table & " join below on " & table & ".ParentID = below.id) " &
+               "delete from " & table & " where id in below", New Dictionary(Of String, Object) From {{"@id", node.ID}})
         node.Remove()
     End Sub
 #End Region

@@ -182,6 +182,7 @@ Public Class Defaults
         ' This runs after the move on purpose, because fileFrom has to be built from the old
         ' folder.
         Main.XMLConfigFilePath = XMLPathDir.Text
+        Main.myDataSource = "Data Source=" + Main.XMLConfigFilePath + "mrd.db;"
         If XonTABS.Checked = True Then
             Main.TabControl1.DrawMode = TabDrawMode.OwnerDrawFixed
             Main.TabPage1.Text = "         "

@@ -965,7 +965,8 @@ Public Class Main
                 End If
         End Select
     End Sub
-    Private Sub QuickConnectCredentials_Click(sender As Object, e As EventArgs) Handles QuickConnectCredentials.Click
+    ' Opening the box with the mouse raises DropDown, and under Mono no Click.
+    Private Sub QuickConnectCredentials_Click(sender As Object, e As EventArgs) Handles QuickConnectCredentials.Click, QuickConnectCredentials.DropDown
         Dim sindex As Integer = QuickConnectCredentials.SelectedIndex
         QuickConnectCredentialsLoad()
         Try
@@ -1230,7 +1231,8 @@ Public Class Main
 #End Region
 #Region "Who & Logoff"
     Private Sub qWho_Click(sender As Object, e As EventArgs) Handles qWho.Click
-        TSsessions.qWho()
+        ' A new instance each time: the default one would keep the account of an earlier Who.
+        Call New TSsessions().qWho()
 
     End Sub
 

@@ -272,7 +272,8 @@ Public Class cMenuFunctions
 
 #Region "Tools"
     Public Shared Sub WhoToolStripMenuItem()
-        TSsessions.Who()
+        ' A new instance each time: the default one would keep the account of an earlier Who.
+        Call New TSsessions().Who()
     End Sub
 
 #End Region

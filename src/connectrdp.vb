@@ -88,6 +88,8 @@ Public Class ConnectRDP
         RDPClient.AdvancedSettings2.GrabFocusOnConnect = True 'grab the keyboard/mouse
         If RDPClient.Parent.GetType.ToString = "System.Windows.Forms.TabPage" Then
             ovFunctions.ovAdd()
+            ' A reconnected tab's entry was removed and is added last: put the entries back in tab order.
+            If reconnect = True Then ovFunctions.ovReIndex()
         End If
         RDPClient.AdvancedSettings.EncryptionEnabled = 1
         RDPClient.Connect()
@@ -264,6 +266,7 @@ Public Class ConnectRDP
         node.Description = RDPClient.Description
         RDPClient.AdvancedSettings2.GrabFocusOnConnect = True 'grab the keyboard/mouse
         ovFunctions.ovAdd()
+        If reconnect = True Then ovFunctions.ovReIndex()
         Main.TreeView1.SelectedNode.ImageIndex = 5
         Main.TreeView1.SelectedNode.SelectedImageIndex = 5
         RDPClient.AdvancedSettings.EncryptionEnabled = 1

@@ -339,7 +339,7 @@ Public Class MyTreeView
                         ' child; images 4 and 5 take it as a peer.
                         Case 0, 1, 3
                             'if target is folder or rootfolder add as child of target
-                            TargetNode.Nodes.Insert(Destination, DropNode)
+                            TargetNode.Nodes.Insert(Math.Min(Destination, TargetNode.Nodes.Count), DropNode)
                             TargetNode.Tag = False 'Sorted
                         Case 4, 5
                             'else add as peer of target
@@ -357,7 +357,7 @@ Public Class MyTreeView
                     Select Case TargetNode.ImageIndex
                         Case 0, 1, 3
                             'if target is folder or rootfolder add as child of target
-                            TargetNode.Nodes.Insert(Destination, DropNode)
+                            TargetNode.Nodes.Insert(Math.Min(Destination, TargetNode.Nodes.Count), DropNode)
                             TargetNode.Tag = False 'Sorted
                         Case 4, 5
                             'else add as peer of target

@@ -88,10 +88,13 @@ Public Class TabControl
                         ' hit it.
                         If e.X >= (r.X + r.Width - 18) AndAlso e.X <= (r.X + r.Width - 18 + 16) AndAlso e.Y >= (r.Y + 2) Then
                             If e.Y <= (r.Y + 18) Then
-
+                                ' Both disconnects act on the selected tab or tree node, so the
+                                ' clicked tab is selected and the tree pointed at it first.
+                                Me.SelectedIndex = i
                                 If Me.SelectedTab.Tag = "QuickConnect" Then
                                     Main.pQuickDisconnect(False, Nothing)
                                 Else
+                                    Main.TreeView1.SelectedPath = Me.SelectedTab.Tag
                                     Main.pDisconnect(False)
                                 End If
                                 Exit For
