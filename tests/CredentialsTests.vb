@@ -93,8 +93,9 @@ Public Class CredentialsTests
     End Sub
 
     <Fact>
-    Public Sub DeleteCredentials_RemovesOnlyTheSelectedOne()
+    Public Sub ToolbarDelete_RemovesOnlyTheSelectedCredential_OrInCredentialsForTheRoot()
         Fresh()
+        Exec("insert into Connections (Type, Name, ParentID, OrderBy) values ('Folder', 'Lab', 1, 0)")
         Form.Tag = "new"
         Form.Show()
         Dim first = Save("First", "one", "pw1")
@@ -102,7 +103,7 @@ Public Class CredentialsTests
         Form.Show()
         Dim second = Save("Second", "two", "pw2")
         Main.TreeView1.SelectedNode = Main.TreeView1.Nodes(0).Nodes(0)
-        Form.DeleteCredentials()
+        Main.DeleteToolStripButton.PerformClick()
 
         Assert.Equal(1, Main.TreeView1.Nodes(0).Nodes.Count)
         Assert.Equal("Second", Main.TreeView1.Nodes(0).Nodes(0).Text)
@@ -111,5 +112,11 @@ Public Class CredentialsTests
         Assert.Equal("", user)
         GetBack(second("Guid"), user, password, gatewayPassword)
         Assert.Equal("two", user)
+
+        ' The Credentials root shares id 1 with the Connections root: only Credentials rows go.
+        Main.TreeView1.SelectedNode = Main.TreeView1.Nodes(0)
+        Main.DeleteToolStripButton.PerformClick()
+        Assert.Equal(0, Query("select * from Credentials").Rows.Count)
+        Assert.Equal(2, Query("select * from Connections").Rows.Count)
     End Sub
 End Class

@@ -28,6 +28,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Job13_ProgramDefaults_SaveComesBackAndMovesDatabase()
         Dim oldFolder = NewDataFolder()
+        LoadTree("")
         Dim newFolder = Path.Combine(Path.GetTempPath(), "mrdmove-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(newFolder)
         Dim defaults = MyRemoteDesktop.My.MyProject.Forms.Defaults
@@ -40,6 +41,12 @@ Public Class MainWindowTests
         Assert.Equal("3390", MyRemoteDesktop.My.MyConfig.Default.RDPPort)
         Assert.Equal(TabDrawMode.OwnerDrawFixed, Main.TabControl1.DrawMode)
         Assert.True(File.Exists(Path.Combine(newFolder, "mrd.db")))
+        ' The moved file is read and written at once: a new connection lands in it.
+        Main.TreeView1.SelectedPath = "Connections"
+        cMenuFunctions.NewConnectionToolStripMenuItem()
+        MyRemoteDesktop.My.MyProject.Forms.ConnectionSettings.OK.PerformClick()
+        Assert.Equal(1, Query("select * from Connections where Type='Connection'").Rows.Count)
+        Assert.StartsWith("Data Source=" & newFolder, Main.myDataSource)
         Assert.False(File.Exists(oldFolder & "mrd.db"))
 
         defaults = MyRemoteDesktop.My.MyProject.Forms.Defaults
