@@ -122,27 +122,38 @@ Public Class ConnectionSettings
 #Region "Database"
     ''' <summary>Runs sql with the given @name values and returns the first column of its first row, if any.</summary>
     Friend Shared Function RunSql(sql As String, values As Dictionary(Of String, Object)) As Object
-        Using connection As New SQLiteConnection(Main.myDataSource)
-            connection.Open()
-            Using command As SQLiteCommand = connection.CreateCommand()
-                command.CommandText = sql
-                For Each value In values
-                    command.Parameters.AddWithValue(value.Key, value.Value)
-                Next
-                Return command.ExecuteScalar()
-            End Using
-        End Using
+        Dim mycon As New SQLiteConnection
+        Dim mycmd As SQLiteCommand
+        mycon.ConnectionString = Main.myDataSource
+        mycon.Open()
+        mycmd = mycon.CreateCommand
+        mycmd.CommandText = sql
+        For Each value In values
+            mycmd.Parameters.AddWithValue(value.Key, value.Value)
+        Next
+        Dim result As Object = mycmd.ExecuteScalar()
+        mycmd.Dispose()
+        mycon.Close()
+        Return result
     End Function
 
     Friend Shared Function GetTable(sql As String, values As Dictionary(Of String, Object)) As DataTable
-        Using connection As New SQLiteConnection(Main.myDataSource), adapter As New SQLiteDataAdapter(sql, connection)
-            For Each value In values
-                adapter.SelectCommand.Parameters.AddWithValue(value.Key, value.Value)
-            Next
-            Dim table As New DataTable
-            adapter.Fill(table)
-            Return table
-        End Using
+        Dim mycon As New SQLiteConnection
+        Dim mycmd As SQLiteCommand
+        Dim table As New DataTable
+        mycon.ConnectionString = Main.myDataSource
+        mycon.Open()
+        mycmd = mycon.CreateCommand
+        mycmd.CommandText = sql
+        For Each value In values
+            mycmd.Parameters.AddWithValue(value.Key, value.Value)
+        Next
+        Dim myAdapter As New SQLiteDataAdapter(mycmd)
+        myAdapter.Fill(table)
+        myAdapter.Dispose()
+        mycmd.Dispose()
+        mycon.Close()
+        Return table
     End Function
 
     ''' <summary>Lists "-" and the credential names, and selects name ("-" when it is not listed).</summary>

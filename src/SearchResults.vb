@@ -48,7 +48,9 @@ Public Class SearchResults
         ' Sized and summed here: under Mono AllCells columns size only once painted, and
         ' GetColumnsWidth(Visible) gives 0.
         Results.AutoResizeColumns()
-        myWidth = Results.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Sum(Function(c) c.Width)
+        For Each myColumn As DataGridViewColumn In Results.Columns
+            If myColumn.Visible Then myWidth += myColumn.Width
+        Next
         Me.Width = myWidth + (Me.Width - Results.ClientRectangle.Width) * 1.4
         myHeight = Results.Rows.GetRowsHeight(DataGridViewElementStates.Visible) + Label1.Height + 10
         myMaxHeight = myHeight + (Me.Height - Me.ClientRectangle.Height) * 1.6

@@ -8,40 +8,40 @@ Public Class ServerContextMenu
 
     Public Sub New()
         Dim connectNewWindow As New MenuItem("Connect New Window", New MenuItem() {
-            New MenuItem("640 x 480", Sub() cMenuFunctions.X480ToolStripMenuItem()),
-            New MenuItem("800 x 600", Sub() cMenuFunctions.X600ToolStripMenuItem()),
-            New MenuItem("1024 x 768", Sub() cMenuFunctions.X768ToolStripMenuItem()),
-            New MenuItem("1280 x 720", Sub() cMenuFunctions.X720ToolStripMenuItem()),
-            New MenuItem("1280 x 800", Sub() cMenuFunctions.X800ToolStripMenuItem()),
-            New MenuItem("1280 x 1024", Sub() cMenuFunctions.X1024ToolStripMenuItem()),
-            New MenuItem("1600 x 1200", Sub() cMenuFunctions.X1200ToolStripMenuItem()),
-            New MenuItem("1680 x 1050", Sub() cMenuFunctions.X1050ToolStripMenuItem()),
-            New MenuItem("1920 x 1080", Sub() cMenuFunctions.X1080ToolStripMenuItem()),
-            New MenuItem("Fullscreen", Sub() cMenuFunctions.FullscreenToolStripMenuItem())})
+            New MenuItem("640 x 480", AddressOf cMenuFunctions.X480ToolStripMenuItem),
+            New MenuItem("800 x 600", AddressOf cMenuFunctions.X600ToolStripMenuItem),
+            New MenuItem("1024 x 768", AddressOf cMenuFunctions.X768ToolStripMenuItem),
+            New MenuItem("1280 x 720", AddressOf cMenuFunctions.X720ToolStripMenuItem),
+            New MenuItem("1280 x 800", AddressOf cMenuFunctions.X800ToolStripMenuItem),
+            New MenuItem("1280 x 1024", AddressOf cMenuFunctions.X1024ToolStripMenuItem),
+            New MenuItem("1600 x 1200", AddressOf cMenuFunctions.X1200ToolStripMenuItem),
+            New MenuItem("1680 x 1050", AddressOf cMenuFunctions.X1050ToolStripMenuItem),
+            New MenuItem("1920 x 1080", AddressOf cMenuFunctions.X1080ToolStripMenuItem),
+            New MenuItem("Fullscreen", AddressOf cMenuFunctions.FullscreenToolStripMenuItem)})
         ' The sort state is kept in the node's Tag as "true" or "false".
-        Dim sortAlphabetical As New MenuItem("Sort Alphabetical", Sub() cMenuFunctions.SortAlphabeticalToolStripMenuItem())
+        Dim sortAlphabetical As New MenuItem("Sort Alphabetical", AddressOf cMenuFunctions.SortAlphabeticalToolStripMenuItem)
         sortAlphabetical.Checked = Object.Equals(Main.TreeView1.SelectedNode.Tag, "true")
 
         MenuItems.AddRange(New MenuItem() {
-            New MenuItem("New Credentials", Sub() cMenuFunctions.NewCredentialsToolStripMenuItem()),
-            New MenuItem("Connect", Sub() cMenuFunctions.ConnectToolStripMenuItem()),
-            New MenuItem("Reconnect", Sub() cMenuFunctions.ReconnectToolStripMenuItem()),
+            New MenuItem("New Credentials", AddressOf cMenuFunctions.NewCredentialsToolStripMenuItem),
+            New MenuItem("Connect", AddressOf cMenuFunctions.ConnectToolStripMenuItem),
+            New MenuItem("Reconnect", AddressOf cMenuFunctions.ReconnectToolStripMenuItem),
             connectNewWindow,
-            New MenuItem("Connect All", Sub() cMenuFunctions.ConnectAllToolStripMenuItem()),
-            New MenuItem("Disconnect", Sub() cMenuFunctions.DisconnectToolStripMenuItem()),
-            New MenuItem("Disconnect All", Sub() cMenuFunctions.DisconnectAllToolStripMenuItem()),
-            New MenuItem("Who", Sub() cMenuFunctions.WhoToolStripMenuItem()),
-            New MenuItem("Copy Server Name", Sub() cMenuFunctions.CopyServerNameToClipboard()),
-            New MenuItem("Copy Server IP", Sub() cMenuFunctions.CopyServerIPToClipboard()),
+            New MenuItem("Connect All", AddressOf cMenuFunctions.ConnectAllToolStripMenuItem),
+            New MenuItem("Disconnect", AddressOf cMenuFunctions.DisconnectToolStripMenuItem),
+            New MenuItem("Disconnect All", AddressOf cMenuFunctions.DisconnectAllToolStripMenuItem),
+            New MenuItem("Who", AddressOf cMenuFunctions.WhoToolStripMenuItem),
+            New MenuItem("Copy Server Name", AddressOf cMenuFunctions.CopyServerNameToClipboard),
+            New MenuItem("Copy Server IP", AddressOf cMenuFunctions.CopyServerIPToClipboard),
             New MenuItem("-"),
-            New MenuItem("New Folder", Sub() cMenuFunctions.NewFolderToolStripMenuItem()),
-            New MenuItem("New Connection", Sub() cMenuFunctions.NewConnectionToolStripMenuItem()),
+            New MenuItem("New Folder", AddressOf cMenuFunctions.NewFolderToolStripMenuItem),
+            New MenuItem("New Connection", AddressOf cMenuFunctions.NewConnectionToolStripMenuItem),
             New MenuItem("-"),
             sortAlphabetical,
             New MenuItem("-"),
-            New MenuItem("Rename", Sub() cMenuFunctions.RenameToolStripMenuItem()),
-            New MenuItem("Delete", Sub() cMenuFunctions.DeleteToolStripMenuItem()),
+            New MenuItem("Rename", AddressOf cMenuFunctions.RenameToolStripMenuItem),
+            New MenuItem("Delete", AddressOf cMenuFunctions.DeleteToolStripMenuItem),
             New MenuItem("-"),
-            New MenuItem("Properties", Sub() cMenuFunctions.PropertiesToolStripMenuItem())})
+            New MenuItem("Properties", AddressOf cMenuFunctions.PropertiesToolStripMenuItem)})
     End Sub
 End Class

@@ -9,6 +9,10 @@ Public Class dbConvertForm
     Private Sub dbConvertForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Posted, not set here: this runs inside Main_Load, and Mono then disables Main's own window
         ' as its handle is finished, which Main.Enabled = True never undoes.
-        Me.BeginInvoke(New MethodInvoker(Sub() Main.Enabled = False))
+        Me.BeginInvoke(New MethodInvoker(AddressOf DisableMain))
+    End Sub
+
+    Private Sub DisableMain()
+        Main.Enabled = False
     End Sub
 End Class

@@ -82,7 +82,9 @@ Public Class ovFunctions
         For Each myTabpage In Main.TabControl1.TabPages
             If myTabpage.Text <> "Overview" Then
                 ' A copy is walked: under Mono the loop would meet the item moved to the end again.
-                For Each myitem In Main.Overview.Items.Cast(Of ListViewItem).ToArray()
+                Dim myitems As ListViewItem() = New ListViewItem(Main.Overview.Items.Count - 1) {}
+                Main.Overview.Items.CopyTo(myitems, 0)
+                For Each myitem In myitems
                     If myTabpage.Text = myitem.Text Then
                         Main.Overview.Items.Remove(myitem)
                         Main.Overview.Items.Add(myitem)

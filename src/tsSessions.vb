@@ -199,7 +199,9 @@ Public Class TSsessions
         Next
 
         ' The visible columns' widths are summed by hand: Mono's GetColumnsWidth answers 0.
-        GridWidth = sessionsForm.tsGrid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Sum(Function(c) c.Width)
+        For Each GridColumn As DataGridViewColumn In sessionsForm.tsGrid.Columns
+            If GridColumn.Visible Then GridWidth += GridColumn.Width
+        Next
         ' The result is rounded when stored in Width. For example, visible columns of 600, a form
         ' width of 763 and a grid width of 747 give 600 + 16 × 1.4 = 622.4, so the width becomes
         ' 622.

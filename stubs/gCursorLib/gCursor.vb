@@ -19,7 +19,8 @@ Namespace gCursorLib
             FontFade
         End Enum
 
-        ''' <summary>Shadow of the text: Font, offset and blur as parts of the font height, ShadowTransp as alpha.</summary>
+        ''' <summary>Shadow of the text: Font, offset and blur as parts of the font height, ShadowTransp as alpha.
+        ''' Kept for the callers that set it; no shadow is drawn, as gTextShadow is never True.</summary>
         Public Class TextShadower
             Public Property Font As Font = SystemFonts.DefaultFont
             Public Property Blur As Single
@@ -45,11 +46,12 @@ Namespace gCursorLib
         Public Property gImageBorderColor As Color = Color.Black
         Public Property gImageBoxColor As Color = Color.White
         Public Property gShowTextBox As Boolean = True
+        ' gBlackBitBack, gShowImageBox and gTextShadow are only drawn as False, which both callers set.
         Public Property gBlackBitBack As Boolean
         Public Property gShowImageBox As Boolean
         Public Property gBoxShadow As Boolean
         Public Property gTextShadow As Boolean
-        ''' <summary>Alpha (0-255) of the picture, or of the image box around it.</summary>
+        ''' <summary>Alpha (0-255) of the picture.</summary>
         Public Property gIBTransp As Integer = 255
 
         Private Text As String
@@ -104,27 +106,16 @@ Namespace gCursorLib
             DragImage = New Bitmap(Math.Max(box.Right, EffectSize) + 4, Math.Max(box.Bottom, EffectSize) + 4, PixelFormat.Format32bppArgb)
             Using g = Graphics.FromImage(DragImage)
                 g.SmoothingMode = SmoothingMode.AntiAlias
-                If gBlackBitBack Then g.FillRectangle(Brushes.Black, box)
                 If gBoxShadow Then
                     Using b As New SolidBrush(Color.FromArgb(70, Color.Black))
                         g.FillRectangle(b, New Rectangle(box.X + 3, box.Y + 3, box.Width, box.Height))
                     End Using
                 End If
                 If Picture IsNot Nothing Then
-                    If gShowImageBox Then
-                        Using b As New SolidBrush(Color.FromArgb(gIBTransp, gImageBoxColor))
-                            g.FillRectangle(b, box)
-                        End Using
-                        g.DrawImage(Picture, Rectangle.Inflate(box, -3, -3))
-                        Using p As New Pen(gImageBorderColor)
-                            g.DrawRectangle(p, box)
-                        End Using
-                    Else
-                        Dim alpha As New ColorMatrix With {.Matrix33 = gIBTransp / 255.0F}
-                        Dim attributes As New ImageAttributes
-                        attributes.SetColorMatrix(alpha)
-                        g.DrawImage(Picture, box, 0, 0, Picture.Width, Picture.Height, GraphicsUnit.Pixel, attributes)
-                    End If
+                    Dim alpha As New ColorMatrix With {.Matrix33 = gIBTransp / 255.0F}
+                    Dim attributes As New ImageAttributes
+                    attributes.SetColorMatrix(alpha)
+                    g.DrawImage(Picture, box, 0, 0, Picture.Width, Picture.Height, GraphicsUnit.Pixel, attributes)
                 Else
                     If gShowTextBox Then
                         Using b As New SolidBrush(Color.FromArgb(TextTransp, gTextBoxColor))
@@ -132,15 +123,6 @@ Namespace gCursorLib
                         End Using
                         Using p As New Pen(gTextBorderColor)
                             g.DrawRectangle(p, box)
-                        End Using
-                    End If
-                    If gTextShadow Then
-                        Dim shift As Single = gTextShadower.Offset * gTextShadower.Font.Height
-                        Dim blur As Single = gTextShadower.Blur * gTextShadower.Font.Height
-                        Using b As New SolidBrush(Color.FromArgb(gTextShadower.ShadowTransp \ If(blur > 0, 3, 1), gTextShadowColor))
-                            For Each d As Single In If(blur > 0, {-blur, 0, blur}, {0.0F})
-                                g.DrawString(Text, gTextShadower.Font, b, New RectangleF(box.X + shift + d, box.Y + shift + d, box.Width, box.Height), format)
-                            Next
                         End Using
                     End If
                     ' FontFade lets a text too long for the box fade out at its right end.
