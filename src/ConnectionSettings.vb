@@ -62,7 +62,7 @@ Public Class ConnectionSettings
     ''' selected connection's folder when a connection is selected), and adds its node there.
     ''' Otherwise saves the form into the selected node's row and node.
     ''' </summary>
-    Friend Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK.Click
+    Private Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK.Click
         Dim node As TreeNode = Main.TreeView1.SelectedNode
         ' "1024 x 768" is kept as ResolutionX 1024 and ResolutionY 768.
         Dim size() As String = Resolution.Text.Split("x"c)

@@ -31,7 +31,7 @@ Public Class FolderSettings
     ''' With Tag "new" adds a folder under the selected folder (the selected connection's folder when
     ''' a connection is selected). Otherwise saves the selected node's row and node.
     ''' </summary>
-    Friend Overridable Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK.Click
+    Protected Overridable Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK.Click
         Dim node As TreeNode = Main.TreeView1.SelectedNode
         If Tag = "new" Then
             If node.Type = "Connection" Then node = node.Parent

@@ -16,7 +16,7 @@ Public Class Rename
     End Sub
 
     ''' <summary>Renames the selected node and its row: in Credentials for credential nodes, else in Connections.</summary>
-    Friend Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK.Click
+    Private Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK.Click
         Dim node As TreeNode = Main.TreeView1.SelectedNode
         Dim table As String = If(node.Type = "Credentials" OrElse node.Type = "CredentialsRoot", "Credentials", "Connections")
         ConnectionSettings.RunSql("update " & table & " set Name=@Name where id=@id", New Dictionary(Of String, Object) From {{"@Name", NewName.Text}, {"@id", node.ID}})

@@ -16,7 +16,7 @@ Public Class RootFolderSettings
     End Sub
 
     ''' <summary>Adds a RootFolder row with ParentID 0 and its node as the last tree root.</summary>
-    Friend Overrides Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Protected Overrides Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim root As TreeNode = AddFolder("RootFolder", 0, FolderName.Text, Description.Text, Credentials.Text)
         Main.TreeView1.Nodes.Add(root)
         Main.TreeView1.SelectedNode = root

@@ -9,16 +9,11 @@ Public Class PuttyTests
 
     ' A RAW connection row to a listener on 127.0.0.1, its node selected, connected as a double-click does.
     Private Function ConnectRaw() As TcpClient
-        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(folder, "stubs", "plink.exe"))
-            folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        Environment.SetEnvironmentVariable("PATH", Path.Combine(folder, "stubs") & ":" & Environment.GetEnvironmentVariable("PATH"))
         NewDataFolder()
         Listener = New TcpListener(IPAddress.Loopback, 0)
         Listener.Start()
         Dim port As Integer = CType(Listener.LocalEndpoint, IPEndPoint).Port
-        Query("insert into Connections (Type, Name, Description, Credentials, ServerName, InheritCredentials, Port, SeparateWindow, AutoSize, ParentID, OrderBy, Protocol, PuttySession) values ('Connection', 'raw" & port & "', '', '00000000-0000-0000-0000-000000000000', '127.0.0.1', 'false', '" & port & "', 'false', 'false', 1, 0, 'RAW', '')")
+        Exec("insert into Connections (Type, Name, Description, Credentials, ServerName, InheritCredentials, Port, SeparateWindow, AutoSize, ParentID, OrderBy, Protocol, PuttySession) values ('Connection', 'raw" & port & "', '', '00000000-0000-0000-0000-000000000000', '127.0.0.1', 'false', '" & port & "', 'false', 'false', 1, 0, 'RAW', '')")
         TreeViewLoad.CredentialsLoadSQL()
         TreeViewLoad.ConnectionsLoadSQL()
         Main.TreeView1.SelectedPath = "Connections/raw" & port

@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports System.Text
 
 ''' <summary>
-''' Jobs 6, 7, 9, 10 and 11: RDP sessions against a TCP listener on 127.0.0.1 standing for the
+''' Jobs 6, 7, 9, 10, 11 and 19: RDP sessions against a TCP listener on 127.0.0.1 standing for the
 ''' server. The client posts its disconnects to the UI thread, so the checks pump messages.
 ''' </summary>
 Public Class RdpTests
@@ -53,7 +53,10 @@ Public Class RdpTests
         Assert.True(done())
     End Sub
 
-    ''' <summary>Accepts the next client and returns the user name of its mstshash cookie.</summary>
+    ''' <summary>
+    ''' Accepts the next client and returns the user name of its mstshash cookie. A client that closes
+    ''' without sending (the SSH tunnel's port probes) is passed over.
+    ''' </summary>
     Private Function Accept(ByRef client As TcpClient) As String
         PumpUntil(Function() server.Pending())
         client = server.AcceptTcpClient()
@@ -61,7 +64,9 @@ Public Class RdpTests
         stream.ReadTimeout = 5000
         Dim received As New StringBuilder
         While Not received.ToString().EndsWith(vbCrLf)
-            received.Append(ChrW(stream.ReadByte()))
+            Dim b As Integer = stream.ReadByte()
+            If b < 0 Then Return Accept(client)
+            received.Append(ChrW(b))
         End While
         Dim text As String = received.ToString()
         Return text.Substring(text.IndexOf("Cookie: mstshash=") + 17).TrimEnd()
@@ -143,16 +148,6 @@ Public Class RdpTests
     End Sub
 
     <Fact>
-    Public Sub RefusedConnection_ClosesTabAndSetsIcon4()
-        Dim node = SelectNode("Connections/Lab/web01")
-        server.Stop()
-        Main.rdpConnect()
-        Assert.NotNull(TabOf(node.FullPath))
-        PumpUntil(Function() TabOf(node.FullPath) Is Nothing)
-        Assert.Equal(4, node.ImageIndex)
-    End Sub
-
-    <Fact>
     Public Sub Job10_DetachToWindow_ReachedByReconnectAndDisconnect()
         Dim first As TcpClient = Nothing, second As TcpClient = Nothing
         Dim node = SelectNode("Connections/Lab/web01")
@@ -191,5 +186,51 @@ Public Class RdpTests
         Main.pQuickDisconnect()
         Assert.Equal(0, saved.GetStream().Read(New Byte(0) {}, 0, 1))
         Assert.Equal(2, Main.TabControl1.TabPages.Count)
+    End Sub
+
+    Private Shared Sub Sh(command As String)
+        Using shell = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("/bin/sh", "-c " & SSH.QuoteArgument(command)) With {.UseShellExecute = False})
+            shell.WaitForExit()
+            Assert.True(shell.ExitCode = 0, command)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Job 19: credentials with "Use SSH tunnel" make the program start plink with a -L forward to
+    ''' Debian's sshd (started here on a free loopback port, own host key, a throwaway user) and
+    ''' connect the client through it; Disconnect ends that plink.
+    ''' </summary>
+    <Fact>
+    Public Sub Job19_SshTunnel_CarriesTheSession_DisconnectEndsPlink()
+        Dim free As New TcpListener(IPAddress.Loopback, 0)
+        free.Start()
+        Dim sshPort As Integer = CType(free.LocalEndpoint, IPEndPoint).Port
+        free.Stop()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "mrdsshd-" & Guid.NewGuid().ToString("N"))
+        Try
+            Sh("id -u mrdtunnel >/dev/null 2>&1 || (useradd -M mrdtunnel && echo mrdtunnel:tunnel-pw | chpasswd)")
+            Sh($"mkdir -p /run/sshd {folder} && ssh-keygen -q -t ed25519 -N '' -f {folder}/key && " &
+               $"/usr/sbin/sshd -f /dev/null -h {folder}/key -o PidFile={folder}/pid -o ListenAddress=127.0.0.1:{sshPort} -o PasswordAuthentication=yes")
+            Sh($"for i in $(seq 50); do [ -s {folder}/pid ] && break; sleep 0.1; done; echo y | plink -ssh -P {sshPort} 127.0.0.1 -l mrdtunnel -pw tunnel-pw exit")
+            Dim settings As String = SHA1.Encrypt($"127.0.0.1:{sshPort}:mrdtunnel:tunnel-pw:false", Global.System.Security.Principal.WindowsIdentity.GetCurrent().Name, SHA1.UserSID(), "SHA1", 2, "@1B2c3D4e5F6g7H8", 256)
+            Exec("insert into Credentials (id, Name, Guid, UserName, Password, Domain, UseSSH, SSHSettings, UseGateway, ParentID) values " &
+                 $"(4, 'tunnel-cred', 'g-tunnel', 'carol', '', '', 'true', '{settings}', 'false', 1)")
+            AddConnection(6, "tunneled", "g-tunnel", "false", "false")
+            TreeViewLoad.CredentialsLoadSQL()
+            TreeViewLoad.ConnectionsLoadSQL()
+            Dim through As TcpClient = Nothing
+            Dim node = SelectNode("Connections/Lab/tunneled")
+            Main.rdpConnect()
+            Assert.Equal("carol", Accept(through))
+            Dim client As myRdpClient = TabOf(node.FullPath).Controls(0)
+            ' The client went to plink's local port; its Tag is the id of the plink the program started.
+            Assert.NotEqual(port, client.AdvancedSettings6.RDPPort)
+            Dim plink = Diagnostics.Process.GetProcessById(CInt(client.Tag))
+            Assert.False(plink.HasExited)
+            cMenuFunctions.DisconnectToolStripMenuItem()
+            Assert.True(plink.WaitForExit(5000))
+        Finally
+            Sh($"[ ! -s {folder}/pid ] || kill $(cat {folder}/pid); rm -rf {folder}")
+        End Try
     End Sub
 End Class

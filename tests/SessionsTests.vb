@@ -1,5 +1,5 @@
-Imports System.Data.SQLite
 Imports System.Linq
+Imports System.Reflection
 
 ''' <summary>Jobs 15 and 16: terminal-server sessions, read from the wtsapi32 stand-in's files.</summary>
 Public Class SessionsTests
@@ -18,13 +18,7 @@ Public Class SessionsTests
     Public Sub Who_OnConnectionNode_ListsUsersSessionsAndRefreshReadsAgain()
         NewDataFolder()
         Dim sessionsPath = SessionsFile("srv15")
-        Using connection As New SQLiteConnection(Main.myDataSource)
-            connection.Open()
-            Using command = connection.CreateCommand()
-                command.CommandText = "insert into Connections (Type, Name, Description, Credentials, ServerName, InheritCredentials, ParentID) values ('Connection', 'one', '', '00000000-0000-0000-0000-000000000000', 'srv15', 'false', 1)"
-                command.ExecuteNonQuery()
-            End Using
-        End Using
+        Exec("insert into Connections (Type, Name, Description, Credentials, ServerName, InheritCredentials, ParentID) values ('Connection', 'one', '', '00000000-0000-0000-0000-000000000000', 'srv15', 'false', 1)")
         Dim node As New MyRemoteDesktop.TreeNode With {.ID = 2, .ParentID = 1}
         Main.TreeView1.Nodes.Add(node)
         Main.TreeView1.SelectedNode = node
@@ -49,20 +43,32 @@ Public Class SessionsTests
     End Sub
 
     <Fact>
-    Public Sub LogoffMenuItem_LogsTheSessionOffOnTheTabsServer()
+    Public Sub LogoffButton_MenuItemLogsTheSessionOffOnTheTabsServer()
         NewDataFolder()
         Dim sessionsPath = SessionsFile("srv16")
         Dim tab As New TabPage("srv16")
         tab.Controls.Add(New myRdpClient With {.Server = "srv16", .CredGuid = "00000000-0000-0000-0000-000000000000"})
         Main.TabControl1.TabPages.Add(tab)
         Main.TabControl1.SelectedTab = tab
+        ' The button's handler fills its menu and opens it. Timers do not tick in Mono's modal menu
+        ' loop, so bob's entry is clicked as the menu opens, and the menu emptied so the loop ends.
+        Dim listed As String = ""
+        Dim pick As EventHandler = Sub()
+                                       Dim items = Main.LogoffMenu.MenuItems.OfType(Of LogoffMenuItem).ToList()
+                                       listed = String.Join(",", items.Select(Function(i) i.Text))
+                                       items.First(Function(i) i.Text = "2:bob").PerformClick()
+                                       Main.LogoffMenu.MenuItems.Clear()
+                                   End Sub
+        AddHandler Main.LogoffMenu.Popup, pick
         Try
-            Dim item As New LogoffMenuItem With {.Text = "2:bob"}
-            item.PerformClick()
+            ' Button.PerformClick needs the window shown: the button's own OnClick raises its Click.
+            GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main.Logoff, {EventArgs.Empty})
+            Assert.Equal("1:alice,2:bob", listed)
             Dim lines = File.ReadAllLines(sessionsPath)
             Assert.DoesNotContain(lines, Function(l) l.Contains("bob"))
             Assert.Equal(3, lines.Length)
         Finally
+            RemoveHandler Main.LogoffMenu.Popup, pick
             Main.TabControl1.TabPages.Remove(tab)
         End Try
     End Sub
