@@ -122,8 +122,8 @@ Public Class ConnectionSettings
 #End Region
 
 #Region "Database"
-    ''' <summary>Runs sql with the given @name values and returns the first column of its first row, if any.</summary>
-    Friend Shared Function RunSql(sql As String, values As Dictionary(Of String, Object)) As Object
+    ''' <summary>Opens a connection and returns a command on it with sql and the given @name values.</summary>
+    Private Shared Function NewCommand(sql As String, values As Dictionary(Of String, Object)) As SQLiteCommand
         Dim mycon As New SQLiteConnection
         Dim mycmd As SQLiteCommand
         mycon.ConnectionString = Main.myDataSource
@@ -133,28 +133,26 @@ Public Class ConnectionSettings
         For Each value In values
             mycmd.Parameters.AddWithValue(value.Key, value.Value)
         Next
+        Return mycmd
+    End Function
+
+    ''' <summary>Runs sql with the given @name values and returns the first column of its first row, if any.</summary>
+    Friend Shared Function RunSql(sql As String, values As Dictionary(Of String, Object)) As Object
+        Dim mycmd As SQLiteCommand = NewCommand(sql, values)
         Dim result As Object = mycmd.ExecuteScalar()
+        mycmd.Connection.Close()
         mycmd.Dispose()
-        mycon.Close()
         Return result
     End Function
 
     Friend Shared Function GetTable(sql As String, values As Dictionary(Of String, Object)) As DataTable
-        Dim mycon As New SQLiteConnection
-        Dim mycmd As SQLiteCommand
+        Dim mycmd As SQLiteCommand = NewCommand(sql, values)
         Dim table As New DataTable
-        mycon.ConnectionString = Main.myDataSource
-        mycon.Open()
-        mycmd = mycon.CreateCommand
-        mycmd.CommandText = sql
-        For Each value In values
-            mycmd.Parameters.AddWithValue(value.Key, value.Value)
-        Next
         Dim myAdapter As New SQLiteDataAdapter(mycmd)
         myAdapter.Fill(table)
         myAdapter.Dispose()
+        mycmd.Connection.Close()
         mycmd.Dispose()
-        mycon.Close()
         Return table
     End Function
 
