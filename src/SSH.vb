@@ -20,7 +20,7 @@ Public Class SSH
         plinkProcess = Process.Start(New ProcessStartInfo("plink.exe", "-P " + QuoteArgument(sshPort) + " -l " + QuoteArgument(UserName) + " -pw " + QuoteArgument(Password) + " -L " + QuoteArgument("localhost:" + rLocalPort + ":" + RemoteHost + ":" + RemotePort) + " -C " + QuoteArgument(sshServer)) With {.CreateNoWindow = False, .RedirectStandardOutput = False, .RedirectStandardInput = False, .RedirectStandardError = False, .UseShellExecute = False})
         plinkProcessID = plinkProcess.Id
         Main.TextBox1.Text = rLocalPort
-        Dim IPHostAddress As IPAddress
+        Dim IPHostAddress As IPAddress = IPAddress.Loopback
         Try
             If My.Computer.Info.OSFullName.Contains("XP") = True Then
                 IPHostAddress = Dns.GetHostEntry("localhost").AddressList(0)
@@ -58,6 +58,7 @@ Public Class SSH
         If socket.Connected Then
             socket.Disconnect(False)
         End If
+        socket.Close()
 
     End Sub
 
@@ -116,9 +117,10 @@ Public Class SSH
             sshServer.Text = SSHSettingsSplit(0)
             sshPort.Text = SSHSettingsSplit(1)
             UserName.Text = SSHSettingsSplit(2)
-            Password.Text = SSHSettingsSplit(3)
+            ' A password may hold colons: it runs from the fourth field to the last but one (the prompt flag).
+            Password.Text = String.Join(":", SSHSettingsSplit, 3, Math.Max(1, SSHSettingsSplit.Length - 4))
             Try
-                If SSHSettingsSplit(4) = "true" Then
+                If SSHSettingsSplit(Math.Max(4, SSHSettingsSplit.Length - 1)) = "true" Then
                     SSHPrompt.Checked = True
                 End If
             Catch

@@ -40,13 +40,13 @@ Public Class ConnectRDP
         Dim keysize As Integer = 256
 
         PW = SHA1.Decrypt(SSHSettings, Username, UserSID, hash, iterations, salt, keysize)
-        Dim sshsplit As String() = PW.Split(":") '0=host,1=port,2=username,3=password,4=prompt to change
+        Dim sshsplit As String() = PW.Split(":") '0=host,1=port,2=username,3 to the last but one=password (may hold colons),last=prompt to change
         sshHost = sshsplit(0)
         sshPort = sshsplit(1)
         sshUserName = sshsplit(2)
-        sshPassword = sshsplit(3)
+        sshPassword = String.Join(":", sshsplit, 3, Math.Max(1, sshsplit.Length - 4))
         Try
-            If sshsplit(4) = "true" Then
+            If sshsplit(Math.Max(4, sshsplit.Length - 1)) = "true" Then
                 Dim frmSSHPrompt As New frmPrompt
                 frmSSHPrompt.ShowDialog("", "Enter SSH Password", "", sshPassword, False)
             End If
@@ -167,7 +167,7 @@ Public Class ConnectRDP
             rdpForm.Tag = "QuickConnect"
         End If
 
-        RDPClient = GetRdpValuesQC(False, 1, TempFormTT, TempFormText, RDPClient)
+        RDPClient = GetRdpValuesQC(reconnect, CredGuid, TempFormTT, TempFormText, RDPClient)
 
         RDPClient.AdvancedSettings2.GrabFocusOnConnect = False 'don't grab the keyboard/mouse
         RDPClient.AdvancedSettings.EncryptionEnabled = 1

@@ -120,7 +120,9 @@ Public Class myRdpClient
     Private Sub myRdpClient_OnLeaveFullScreenMode(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.OnLeaveFullScreenMode
         Dim myRdp As myRdpClient = sender
 
-        Dim myParent As Form = sender.parent
+        Dim myParent As Form = TryCast(sender.parent, Form)
+        ' A client in a tab page stays docked in its tab: there is no window to restore.
+        If myParent Is Nothing Then Exit Sub
 
         '
         'Bugworkaround for fullscreentoggle

@@ -73,8 +73,11 @@ Public Class TSsessions
                     ConnectRDP.pGetCredentials(StoredCredentialGUID, blank, Me.user, Me.password, Me.domain, CredDomain, CM, blank, blank, blank, blank, blank)
                     Dim GWImpersonate As New Impersonate(user, password, domain)
                     GWImpersonate.BeginImpersonation()
-                    Who(ServerName)
-                    GWImpersonate.EndImpersonation()
+                    Try
+                        Who(ServerName)
+                    Finally
+                        GWImpersonate.EndImpersonation()
+                    End Try
 
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Information, Nothing)
@@ -145,8 +148,11 @@ Public Class TSsessions
                     ConnectRDP.pGetCredentials(CredentialsGUID, blank, Me.user, Me.password, Me.domain, CredDomain, CM, blank, blank, blank, blank, blank)
                     Dim GWImpersonate As New Impersonate(Me.user, Me.password, Me.domain)
                     GWImpersonate.BeginImpersonation()
-                    Who(ServerName)
-                    GWImpersonate.EndImpersonation()
+                    Try
+                        Who(ServerName)
+                    Finally
+                        GWImpersonate.EndImpersonation()
+                    End Try
 
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Information, Nothing)
@@ -232,8 +238,11 @@ Public Class TSsessions
                 Try
                     Dim GWImpersonate As New Impersonate(user, password, domain)
                     GWImpersonate.BeginImpersonation()
-                    rdpSessions = rdpUtil.GetServerSessions(ServerName)
-                    GWImpersonate.EndImpersonation()
+                    Try
+                        rdpSessions = rdpUtil.GetServerSessions(ServerName)
+                    Finally
+                        GWImpersonate.EndImpersonation()
+                    End Try
 
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Information, Nothing)
@@ -272,8 +281,11 @@ Public Class TSsessions
         Try
             Dim GWImpersonate As New Impersonate(user, password, domain)
             GWImpersonate.BeginImpersonation()
-            RDPUtility.LogoffSession(ServerName, CInt(tsGrid.Rows(tsGrid.CurrentCell.RowIndex).Cells("SessionID").Value))
-            GWImpersonate.EndImpersonation()
+            Try
+                RDPUtility.LogoffSession(ServerName, CInt(tsGrid.Rows(tsGrid.CurrentCell.RowIndex).Cells("SessionID").Value))
+            Finally
+                GWImpersonate.EndImpersonation()
+            End Try
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Nothing)
         End Try

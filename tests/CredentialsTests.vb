@@ -66,12 +66,12 @@ Public Class CredentialsTests
         SSHForm.sshServer.Text = "127.0.0.1"
         SSHForm.sshPort.Text = "2222"
         SSHForm.UserName.Text = "tunnel"
-        SSHForm.Password.Text = "tunnel-pw"
+        SSHForm.Password.Text = "tunnel:pw"
         SSHForm.SSHPrompt.Checked = True
         SSHForm.OK.PerformClick()
         Assert.True(Form.Enabled)
         Dim row = Save("Tunnel", "bob", "")
-        Assert.DoesNotContain("tunnel-pw", row("SSHSettings").ToString)
+        Assert.DoesNotContain("tunnel:pw", row("SSHSettings").ToString)
 
         ' Properties on the saved node, then the SSH dialog again.
         Main.TreeView1.SelectedNode = Main.TreeView1.Nodes(0).Nodes(0)
@@ -81,7 +81,7 @@ Public Class CredentialsTests
         Assert.Equal("127.0.0.1", SSHForm.sshServer.Text)
         Assert.Equal("2222", SSHForm.sshPort.Text)
         Assert.Equal("tunnel", SSHForm.UserName.Text)
-        Assert.Equal("tunnel-pw", SSHForm.Password.Text)
+        Assert.Equal("tunnel:pw", SSHForm.Password.Text)
         Assert.True(SSHForm.SSHPrompt.Checked)
         SSHForm.Cancel.PerformClick()
 

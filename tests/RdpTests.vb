@@ -122,6 +122,31 @@ Public Class RdpTests
         Assert.Null(WindowOf(node.FullPath))
     End Sub
 
+    ''' <summary>
+    ''' A full-screen window turned into a tab stays full screen; leaving full screen there finds a tab
+    ''' page as the client's parent. The stand-in raises OnLeaveFullScreenMode from a posted call, whose
+    ''' exceptions Mono drops: a handler added after the program's shows that the program's ran through.
+    ''' </summary>
+    <Fact>
+    Public Sub Job7_FullScreenWindowTurnedIntoTab_LeavesFullScreenInItsTab()
+        Dim web As TcpClient = Nothing
+        Dim node = SelectNode("Connections/Lab/web01")
+        cMenuFunctions.FullscreenToolStripMenuItem()
+        Assert.Equal("alice", Accept(web))
+        Dim window = WindowOf(node.FullPath)
+        Dim client As myRdpClient = window.Controls(0)
+        Dim full = Application.OpenForms.Cast(Of Form).First(Function(f) f.FormBorderStyle = FormBorderStyle.None AndAlso f.Text = client.FullScreenTitle)
+        ' The window's Convert to Tab button, then Ctrl+Alt+Break in the full-screen session.
+        GetType(rdpForm).GetMethod("t_MinTrayBtnClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(window, {Nothing, EventArgs.Empty})
+        Assert.Same(TabOf(node.FullPath), client.Parent)
+        Dim handled As Boolean = False
+        AddHandler client.OnLeaveFullScreenMode, Sub() handled = True
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(full, {New KeyEventArgs(Keys.Control Or Keys.Alt Or Keys.Pause)})
+        PumpUntil(Function() handled)
+        Assert.False(client.FullScreen)
+        Assert.Same(TabOf(node.FullPath), client.Parent)
+    End Sub
+
     <Fact>
     Public Sub Job9_ReconnectInSameTab_DisconnectAndDroppedServerCloseTab()
         Dim first As TcpClient = Nothing, second As TcpClient = Nothing, third As TcpClient = Nothing
@@ -197,8 +222,9 @@ Public Class RdpTests
 
     ''' <summary>
     ''' Job 19: credentials with "Use SSH tunnel" make the program start plink with a -L forward to
-    ''' Debian's sshd (started here on a free loopback port, own host key, a throwaway user) and
-    ''' connect the client through it; Disconnect ends that plink.
+    ''' Debian's sshd (started here on a free loopback port, own host key, a throwaway user whose
+    ''' password holds a colon, the stored SSH settings' field separator) and connect the client
+    ''' through it; Disconnect ends that plink.
     ''' </summary>
     <Fact>
     Public Sub Job19_SshTunnel_CarriesTheSession_DisconnectEndsPlink()
@@ -208,11 +234,11 @@ Public Class RdpTests
         free.Stop()
         Dim folder As String = Path.Combine(Path.GetTempPath(), "mrdsshd-" & Guid.NewGuid().ToString("N"))
         Try
-            Sh("id -u mrdtunnel >/dev/null 2>&1 || (useradd -M mrdtunnel && echo mrdtunnel:tunnel-pw | chpasswd)")
+            Sh("id -u mrdcolon >/dev/null 2>&1 || (useradd -M mrdcolon && echo mrdcolon:tunnel:pw | chpasswd)")
             Sh($"mkdir -p /run/sshd {folder} && ssh-keygen -q -t ed25519 -N '' -f {folder}/key && " &
                $"/usr/sbin/sshd -f /dev/null -h {folder}/key -o PidFile={folder}/pid -o ListenAddress=127.0.0.1:{sshPort} -o PasswordAuthentication=yes")
-            Sh($"for i in $(seq 50); do [ -s {folder}/pid ] && break; sleep 0.1; done; echo y | plink -ssh -P {sshPort} 127.0.0.1 -l mrdtunnel -pw tunnel-pw exit")
-            Dim settings As String = SHA1.Encrypt($"127.0.0.1:{sshPort}:mrdtunnel:tunnel-pw:false", Global.System.Security.Principal.WindowsIdentity.GetCurrent().Name, SHA1.UserSID(), "SHA1", 2, "@1B2c3D4e5F6g7H8", 256)
+            Sh($"for i in $(seq 50); do [ -s {folder}/pid ] && break; sleep 0.1; done; echo y | plink -ssh -P {sshPort} 127.0.0.1 -l mrdcolon -pw tunnel:pw exit")
+            Dim settings As String = SHA1.Encrypt($"127.0.0.1:{sshPort}:mrdcolon:tunnel:pw:false", Global.System.Security.Principal.WindowsIdentity.GetCurrent().Name, SHA1.UserSID(), "SHA1", 2, "@1B2c3D4e5F6g7H8", 256)
             Exec("insert into Credentials (id, Name, Guid, UserName, Password, Domain, UseSSH, SSHSettings, UseGateway, ParentID) values " &
                  $"(4, 'tunnel-cred', 'g-tunnel', 'carol', '', '', 'true', '{settings}', 'false', 1)")
             AddConnection(6, "tunneled", "g-tunnel", "false", "false")

@@ -77,7 +77,7 @@ Namespace TS
         End Function
 
         <DllImport("wtsapi32.dll")> _
-        Private Shared Function WTSQuerySessionInformation(ByVal hServer As IntPtr, ByVal SessionId As Integer, ByVal WTSInfoClass As WTS_INFO_CLASS, <MarshalAs(UnmanagedType.LPStr)> ByRef ppBuffer As String, ByRef BytesReturned As Integer) As Boolean
+        Private Shared Function WTSQuerySessionInformation(ByVal hServer As IntPtr, ByVal SessionId As Integer, ByVal WTSInfoClass As WTS_INFO_CLASS, ByRef ppBuffer As IntPtr, ByRef BytesReturned As Integer) As Boolean
         End Function
 
         <DllImport("wtsapi32.dll", SetLastError:=True)> _
@@ -120,6 +120,7 @@ Namespace TS
             End Try
 
             If WTSEnumerateSessions(hServer, 0, 1, sessionInfoList, SessionCount) = False Then
+                WTSCloseServer(hServer)
                 Throw New Exception(String.Format("EnumerateWTSSessions error. Error Code: {0}.", Marshal.GetLastWin32Error()))
             End If
 
@@ -139,10 +140,15 @@ Namespace TS
             Dim hServer As IntPtr = OpenServerHandle(hostName)
             Dim bytesReturned As Integer
             Dim result As String = ""
+            Dim buffer As IntPtr
 
-            If WTSQuerySessionInformation(hServer, sessionID, wtsInfo, result, bytesReturned) = False Then
+            If WTSQuerySessionInformation(hServer, sessionID, wtsInfo, buffer, bytesReturned) = False Then
                 result = ""
+            Else
+                result = Marshal.PtrToStringAnsi(buffer)
+                WTSFreeMemory(buffer)
             End If
+            WTSCloseServer(hServer)
 
             Return result
         End Function

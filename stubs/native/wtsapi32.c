@@ -124,7 +124,7 @@ int WTSEnumerateSessions(void *server, int reserved, int version, WTS_SESSION_IN
     return 1;
 }
 
-/* The string is malloc'd: the runtime frees a ByRef LPStr with CoTaskMemFree (free under Mono). */
+/* The string is malloc'd; the caller frees it with WTSFreeMemory. */
 int WTSQuerySessionInformation(void *server, int id, int infoClass, char **buffer, int *bytes)
 {
     session *s;
