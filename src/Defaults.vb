@@ -109,7 +109,8 @@ Public Class Defaults
         If Not XMLPathDir.Text.EndsWith("\") Then
             XMLPathDir.Text += "\"
         End If
-        If Not Main.XMLConfigFilePath = XMLPathDir.Text Then
+        ' Full paths are compared, so a doubled separator does not make the same folder look new.
+        If Not System.IO.Path.GetFullPath(Main.XMLConfigFilePath) = System.IO.Path.GetFullPath(XMLPathDir.Text) Then
             Dim n As Integer = 0
             If System.IO.File.Exists(XMLPathDir.Text & "mrd.db") Then
                 n = MsgBox("Mrd.db already exists, do you want to overwrite it?", _
@@ -198,7 +199,7 @@ Public Class Defaults
         FolderBrowserDialog1.SelectedPath = XMLPathDir.Text
         FolderBrowserDialog1.ShowDialog()
         If FolderBrowserDialog1.SelectedPath <> Nothing Then
-            XMLPathDir.Text = FolderBrowserDialog1.SelectedPath & "\"
+            XMLPathDir.Text = FolderBrowserDialog1.SelectedPath.TrimEnd("\"c) & "\"
         End If
     End Sub
 

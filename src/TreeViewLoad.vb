@@ -96,8 +96,8 @@ Public Class TreeViewLoad
             End If
 
         Next
-        ' Expands the second top-level node. This throws if the tree has fewer than two roots.
-        Main.TreeView1.Nodes(1).Expand()
+        ' Expands the second top-level node, when the tree has one.
+        If Main.TreeView1.Nodes.Count > 1 Then Main.TreeView1.Nodes(1).Expand()
     End Sub
 
     Public Shared Function ConnectionsFillChild(ByVal [parent] As TreeNode, ByVal IID As String) As Integer
@@ -165,7 +165,7 @@ Public Class TreeViewLoad
 
     ''' <summary>
     ''' Opens a fresh connection on every call. Open and fill errors are shown in a message box
-    ''' instead of being thrown.
+    ''' instead of being thrown; a failed fill returns an empty table.
     ''' </summary>
     Private Shared Function PDataset(ByVal select_statement As String, ByVal parentID As String) As DataSet
         Dim conn As New SQLiteConnection()
@@ -184,6 +184,7 @@ Public Class TreeViewLoad
             myAdapter.Fill(myData)
         Catch myError As Exception
             MsgBox(myError.Message, MsgBoxStyle.Information)
+            myData.Tables.Add()
         End Try
         ' The DataSet is disconnected, so it stays usable after the connection closes.
         conn.Close()

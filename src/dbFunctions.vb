@@ -289,7 +289,7 @@ Public Class dbFunctions
                     Case "Console"
                         strConsole = child.InnerText
                     Case "InheritCredentials"
-                        strInheritCredentials = child.InnerText
+                        strInheritCredentials = child.InnerText.ToLower
                     Case "LocalDrives"
                         strLocalDrives = child.InnerText
                     Case "Printer"

@@ -367,7 +367,7 @@ Public Class MyTreeView
 
                     'reset tabpages tag with new path
                     For Each TabPage As TabPage In Main.TabControl1.TabPages
-                        If TabPage.Tag Is OldPath Then
+                        If TabPage.Tag = OldPath Then
                             TabPage.Tag = DropNode.FullPath
                             Exit For
                         End If

@@ -8,7 +8,7 @@ Public Class ImportTests
     ' Office holds a subfolder between its two connections; Gateway and Lab follow the whole subtree.
     Private Const ServersXml As String = "<Connections>" &
         "<Folder Name='Office' Description='Office servers' Credentials='g-1' Sorted='false'>" &
-        "<Connection Name='Mail' ServerName='mail.local'><Description>Mail server</Description><Port>3390</Port><ResolutionY>1080</ResolutionY><Credentials>g-2</Credentials><Clipboard>False</Clipboard></Connection>" &
+        "<Connection Name='Mail' ServerName='mail.local'><Description>Mail server</Description><Port>3390</Port><ResolutionY>1080</ResolutionY><Credentials>g-2</Credentials><InheritCredentials>False</InheritCredentials><Clipboard>False</Clipboard></Connection>" &
         "<Folder Name='Inner' Description='' Credentials='' Sorted='false'><Connection Name='Deep' ServerName='deep'><Port>3393</Port></Connection></Folder>" &
         "<Connection Name='Files' ServerName='files'><Description>File server</Description><Port>3391</Port><ResolutionY>600</ResolutionY></Connection>" &
         "</Folder>" &
@@ -54,6 +54,7 @@ Public Class ImportTests
         Assert.Equal("1080", rows("Mail")("ResolutionY"))
         Assert.Equal("g-2", rows("Mail")("Credentials"))
         Assert.Equal("false", rows("Mail")("Clipboard"))
+        Assert.Equal("false", rows("Mail")("InheritCredentials"))
         Assert.Equal("3393", rows("Deep")("Port"))
         Assert.Equal("800", rows("Files")("ResolutionX"))
         Assert.Equal("3392", rows("Gateway")("Port"))

@@ -25,6 +25,55 @@ Public Class MainWindowTests
         Next
     End Sub
 
+    ''' <summary>Starts a timer that, inside a modal loop, answers each message box Yes, adding it to boxes, and cancels any other dialog.</summary>
+    Private Shared Function AnswerDialogs(boxes As List(Of Form)) As Timer
+        Dim answers As New Timer With {.Interval = 50}
+        AddHandler answers.Tick, Sub()
+                                     For Each dialog In Application.OpenForms.OfType(Of Form).Where(Function(f) f.Modal).ToList()
+                                         If dialog.GetType().Name = "MessageBoxForm" Then boxes.Add(dialog)
+                                         dialog.DialogResult = If(dialog.GetType().Name = "MessageBoxForm", DialogResult.Yes, DialogResult.Cancel)
+                                     Next
+                                 End Sub
+        answers.Start()
+        Return answers
+    End Function
+
+    <Fact>
+    Public Sub Job12_Search_WithoutDatabase_ShowsTheErrorThenNotFound()
+        NewDataFolder(False)
+        Dim boxes As New List(Of Form)
+        Dim answers = AnswerDialogs(boxes)
+        Try
+            Main.SearchTextBox.Text = "web"
+            Main.SearchButton.PerformClick()
+        Finally
+            answers.Dispose()
+        End Try
+        Assert.Equal(2, boxes.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Job13_ProgramDefaults_BrowseCancelledOrDoubledSeparator_KeepsDatabase()
+        Dim folder = NewDataFolder()
+        LoadTree("insert into Connections (Type, Name, Description, ParentID) values ('Connection', 'kept', '', 1)")
+        ' The folder as the program keeps it: StartupPath and a backslash.
+        Main.XMLConfigFilePath = folder.TrimEnd(Path.DirectorySeparatorChar) & "\"
+        Dim boxes As New List(Of Form)
+        Dim answers = AnswerDialogs(boxes)
+        Try
+            Dim defaults = MyRemoteDesktop.My.MyProject.Forms.Defaults
+            defaults.Show()
+            defaults.Browse.PerformClick()
+            Assert.Equal(Main.XMLConfigFilePath, defaults.XMLPathDir.Text)
+            defaults.XMLPathDir.Text &= "\"
+            defaults.OK.PerformClick()
+        Finally
+            answers.Dispose()
+        End Try
+        Assert.Empty(boxes)
+        Assert.Equal(1, Query("select * from Connections where Name='kept'").Rows.Count)
+    End Sub
+
     <Fact>
     Public Sub Job13_ProgramDefaults_SaveComesBackAndMovesDatabase()
         Dim oldFolder = NewDataFolder()

@@ -11,6 +11,18 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub TreeLoads_AfterTheCredentialsRootIsDeleted()
+        NewDataFolder()
+        TreeViewLoad.CredentialsLoadSQL()
+        TreeViewLoad.ConnectionsLoadSQL()
+        Main.TreeView1.SelectedNode = Main.TreeView1.Nodes(0)
+        Main.DeleteToolStripButton.PerformClick()
+        TreeViewLoad.CredentialsLoadSQL()
+        TreeViewLoad.ConnectionsLoadSQL()
+        Assert.Equal({"Connections"}, Main.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub OlderDatabase_GetsPuttyAndGatewayColumns()
         NewDataFolder(False)
         Exec("CREATE TABLE Credentials (id integer PRIMARY KEY NOT NULL, Name text NOT NULL, Guid text, UseSSH text, SSHSettings text, Description text, UserName text, Password text, Domain text, PasswordPrompt text, ParentID integer NOT NULL, Sorted text, OrderBy integer);" &

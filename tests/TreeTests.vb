@@ -114,6 +114,24 @@ Public Class TreeTests
     End Sub
 
     <Fact>
+    Public Sub DropConnectedConnection_ItsTabFollows_DisconnectClosesIt()
+        LoadTree()
+        Dim session = Node("Connections/Servers/zeta")
+        session.ImageIndex = 5
+        Dim tab As New TabPage(session.Text) With {.Tag = session.FullPath}
+        tab.Controls.Add(New myRdpClient())
+        Main.TabControl1.TabPages.Add(tab)
+        Try
+            Drop(session, Node("Connections/Lab"))
+            MenuFor("Connections/Lab/zeta").MenuItems(5).PerformClick()
+            Assert.Equal({"Overview"}, Main.TabControl1.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+            Assert.Equal(4, Node("Connections/Lab/zeta").ImageIndex)
+        Finally
+            Main.TabControl1.TabPages.Remove(tab)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SwapTabPages_SwapsTabsAndOverviewFollows()
         NewDataFolder()
         Dim tabs = Main.TabControl1
