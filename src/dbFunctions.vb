@@ -37,9 +37,11 @@ Public Class dbFunctions
                 dbConvertForm.TopMost = True
                 dbConvertForm.Status.AppendText("*** Importing Credentials.xml to Database ***" & vbNewLine)
                 ImportCredentials()
+                dbConvertForm.CloseMe.Enabled = True
             End If
 
             If Main.FileExists(Main.XMLConfigFilePath & "servers.xml") Then
+                dbConvertForm.Show()
                 dbConvertForm.Status.AppendText("*** Importing Servers.xml to Database ***" & vbNewLine)
                 preImportConnections()
                 ' ImportCount is shared and also counts the credentials added before, so this
@@ -50,6 +52,7 @@ Public Class dbFunctions
 
         Catch ex As Exception
             MsgBox(ex.Message, vbExclamation)
+            sqliteConnection.Close()
         End Try
     End Sub
 

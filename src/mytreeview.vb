@@ -101,7 +101,7 @@ Public Class MyTreeView
 
             ' Only an exact match of the whole path selects the node; a path that only partly
             ' matches throws.
-            If value = currentNode.FullPath Then
+            If Not currentNode Is Nothing AndAlso value = currentNode.FullPath Then
                 SelectedNode = currentNode
             Else
                 Throw New ArgumentOutOfRangeException("SelectedPath", value, "SelectedPath not found")
@@ -424,7 +424,8 @@ Public Class MyTreeView
                 End Try
 
                 ' Clicking empty space removes the menu; clicking a node builds a new
-                ' ServerContextMenu each time.
+                ' ServerContextMenu each time. The previous one is disposed.
+                If Not Me.ContextMenu Is Nothing Then Me.ContextMenu.Dispose()
                 If SelectedPath = "" Then
                     Me.ContextMenuStrip = Nothing
                     Me.ContextMenu = Nothing
