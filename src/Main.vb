@@ -206,11 +206,11 @@ Public Class Main
     Private Sub Reload_Click(sender As Object, e As EventArgs) Handles Reload.Click
         TreeView1.Nodes.Clear()
         ' Adding Credentials first keeps it at Nodes(0), so Nodes(1) is the first connection root.
-        ' Selecting it requires ConnectionsLoadSQL to have added at least one root.
+        ' Without a Credentials root (deleted), the first root is selected instead.
         TreeView1.Nodes.Add("Credentials", "Credentials", 2, 2)
         TreeViewLoad.CredentialsLoadSQL()
         TreeViewLoad.ConnectionsLoadSQL()
-        TreeView1.SelectedNode = TreeView1.Nodes(1)
+        If TreeView1.Nodes.Count > 0 Then TreeView1.SelectedNode = TreeView1.Nodes(Math.Min(1, TreeView1.Nodes.Count - 1))
     End Sub
     Private Sub ProgramDefaults_Click(sender As Object, e As EventArgs) Handles ProgramDefaults.Click
         'Show program defaults form
@@ -411,7 +411,7 @@ Public Class Main
         End Try
 
         'Select the connections folder by default
-        TreeView1.SelectedNode = TreeView1.Nodes(1)
+        If TreeView1.Nodes.Count > 0 Then TreeView1.SelectedNode = TreeView1.Nodes(Math.Min(1, TreeView1.Nodes.Count - 1))
 
         'Set default tag on FolderSettingsForm
         FolderSettings.Tag = "Connections"

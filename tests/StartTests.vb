@@ -13,13 +13,12 @@ Public Class StartTests
     <Fact>
     Public Sub TreeLoads_AfterTheCredentialsRootIsDeleted()
         NewDataFolder()
-        TreeViewLoad.CredentialsLoadSQL()
-        TreeViewLoad.ConnectionsLoadSQL()
+        Main.Reload.PerformClick()
         Main.TreeView1.SelectedNode = Main.TreeView1.Nodes(0)
         Main.DeleteToolStripButton.PerformClick()
-        TreeViewLoad.CredentialsLoadSQL()
-        TreeViewLoad.ConnectionsLoadSQL()
+        Main.Reload.PerformClick()
         Assert.Equal({"Connections"}, Main.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Assert.Same(Main.TreeView1.Nodes(0), Main.TreeView1.SelectedNode)
     End Sub
 
     <Fact>
