@@ -1243,8 +1243,8 @@ Public Class Main
 
         Dim t As New TS.RDPUtility
         LogoffUser.DropDownItems.Clear()
-        ' There is nothing to list on the Overview tab (index 0).
-        If TabControl1.SelectedIndex < 1 Then Exit Sub
+        ' There is nothing to list on the Overview tab (index 0), nor on a PuTTY tab (its TextBox).
+        If TabControl1.SelectedIndex < 1 OrElse Not TypeOf TabControl1.SelectedTab.Controls(0) Is myRdpClient Then Exit Sub
         Dim mySessions As TS.RDPSessionCollection = Nothing
         Dim myRDPForm As myRdpClient = TabControl1.SelectedTab.Controls(0)
 
@@ -1335,7 +1335,7 @@ Public Class Main
         ' Point(0, Height) opens the menu just under the button's left edge.
         Logoff.ContextMenu = LogoffMenu
         LogoffMenu.MenuItems.Clear()
-        If TabControl1.SelectedIndex < 1 Then Exit Sub
+        If TabControl1.SelectedIndex < 1 OrElse Not TypeOf TabControl1.SelectedTab.Controls(0) Is myRdpClient Then Exit Sub
         Dim mySessions As TS.RDPSessionCollection = Nothing
         Dim myRDPForm As myRdpClient = TabControl1.SelectedTab.Controls(0)
 

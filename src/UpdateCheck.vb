@@ -195,6 +195,11 @@ Public Class UpdateCheck
             Case 4
                 Label1.Text = sError
             Case 5
+                ' Without a content length (MaxBytes -1) only the bytes so far are known.
+                If MaxBytes < 0 Then
+                    Label1.Text = "Downloading " & FormatNumber(CurrentBytes / 1024, 0) & "KB"
+                    Exit Select
+                End If
                 'Update progress bar
                 DownloadProgress.Maximum = MaxBytes
                 If DownloadProgress.Value > DownloadProgress.Maximum Then
@@ -246,18 +251,24 @@ Public Class UpdateCheck
                 End If
                 Length = iStream.Read(Buffer, 0, 1000)
                 fs.Write(Buffer, 0, Length)
-                If CurrentBytes + Length > MaxBytes Then
+                If MaxBytes > -1 AndAlso CurrentBytes + Length > MaxBytes Then
                     CurrentBytes = MaxBytes
                 Else
                     CurrentBytes += Length
                 End If
             Loop While Length
-            CurrentBytes = MaxBytes
+            If MaxBytes > -1 Then CurrentBytes = MaxBytes
             iStream.Close()
             fs.Close()
             Return sResponseData
         Catch
             MsgBox(Err.Description)
+            ' A failed download starts no installer: DownloadUpdate stops and the form shows the error.
+            sError = Err.Description
+            Status = 4
+            StopThread = True
+            fs.Close()
+            If iStream IsNot Nothing Then iStream.Close()
         End Try
     End Function
 

@@ -168,7 +168,7 @@ Public Class cMenuFunctions
         Dim mytarget As Integer = Main.TabControl1.SelectedIndex
         Dim targetString As TreeNode
 
-        Dim rdpSession As New myRdpClient
+        Dim rdpSession As myRdpClient
 
         For Each child As TreeNode In Main.TreeView1.SelectedNode.Nodes
             If child.ImageIndex = 5 Then
@@ -184,9 +184,15 @@ Public Class cMenuFunctions
                             Main.TreeView1.SelectedNode.ImageIndex = 4
                             Main.TreeView1.SelectedNode.SelectedImageIndex = 4
                             Main.TreeView1.SelectedNode = DirectCast(targetString, TreeNode)
-                            rdpSession = DirectCast(myform.Controls(0), myRdpClient)
-                            rdpSession.Disconnect()
-                            rdpSession.Dispose()
+                            If TypeOf myform.Controls(0) Is TabControl Then
+                                ' A PuTTY window ends as in Main.Disconnect: its TextBox docked to
+                                ' Bottom ends plink.
+                                DirectCast(myform.Controls(0), TabControl).TabPages(0).Controls(0).Dock = DockStyle.Bottom
+                            Else
+                                rdpSession = DirectCast(myform.Controls(0), myRdpClient)
+                                rdpSession.Disconnect()
+                                rdpSession.Dispose()
+                            End If
                             myform.Dispose()
                         End If
                     Next
@@ -201,10 +207,16 @@ Public Class cMenuFunctions
                             ' This runs while the session's tab is still selected, so ovRemove
                             ' gets that tab's index before the page is disposed.
                             ovFunctions.ovRemove(Main.TabControl1.SelectedIndex)
-                            rdpSession = DirectCast(Main.TabControl1.SelectedTab.Controls(0), myRdpClient)
-                            rdpSession.Disconnect()
-                            rdpSession.Dispose()
-                            Main.TabControl1.SelectedTab.Dispose()
+                            If TypeOf Main.TabControl1.SelectedTab.Controls(0) Is TextBox Then
+                                ' A PuTTY tab ends as in Main.Disconnect: its TextBox docked to Bottom
+                                ' ends plink and takes the page with it.
+                                Main.TabControl1.SelectedTab.Controls(0).Dock = DockStyle.Bottom
+                            Else
+                                rdpSession = DirectCast(Main.TabControl1.SelectedTab.Controls(0), myRdpClient)
+                                rdpSession.Disconnect()
+                                rdpSession.Dispose()
+                                Main.TabControl1.SelectedTab.Dispose()
+                            End If
                             ' Setting the counter to its upper bound ends the loop after the first
                             ' match. Disposing the page shifts the later tab indices, so the loop
                             ' must not go on with the old count.

@@ -17,6 +17,8 @@ Public Class ovFunctions
             ' Thumbnails are 200x170; GetThumbnailImage needs the unused callback and a zero
             ' IntPtr.
             Main.OverviewImages.Images.Add(thumb.GetThumbnailImage(200, 170, Nothing, New IntPtr))
+            thumb.Dispose()
+            captureFull.Dispose()
             Main.Overview.View = View.LargeIcon
             Dim myitem As ListViewItem = Main.Overview.Items.Add(Main.TabControl1.SelectedTab.Text)
             myitem.ImageIndex = tabindex
@@ -49,6 +51,8 @@ Public Class ovFunctions
 
                 Dim thumb As New Bitmap(captureFull)
                 Main.OverviewImages.Images(tabindex) = thumb.GetThumbnailImage(200, 170, Nothing, New IntPtr)
+                thumb.Dispose()
+                captureFull.Dispose()
                 Main.Overview.Items(tabindex).Text = Main.TabControl1.SelectedTab.Text
                 Main.Overview.Items(tabindex).ImageIndex = tabindex
             Catch

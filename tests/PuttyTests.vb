@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
@@ -73,6 +74,33 @@ Public Class PuttyTests
             ' plink is gone: the listener's side reads the end of the stream.
             client.GetStream().ReadTimeout = 10000
             Assert.Equal(0, client.GetStream().Read(New Byte(0) {}, 0, 1))
+        End Using
+    End Sub
+
+    ' Disconnect All on the Connections root: the session's page or window goes, plink ends, icon 4.
+    Private Sub DisconnectAllEnds(closed As Control, client As TcpClient)
+        Main.TreeView1.SelectedPath = "Connections"
+        cMenuFunctions.DisconnectAllToolStripMenuItem()
+        Assert.True(closed.IsDisposed)
+        Assert.Equal(4, Node.ImageIndex)
+        client.GetStream().ReadTimeout = 10000
+        Assert.Equal(0, client.GetStream().Read(New Byte(0) {}, 0, 1))
+    End Sub
+
+    <Fact>
+    Public Sub DisconnectAll_EndsPlinkInATabAndInAWindow()
+        Using client As TcpClient = ConnectRaw()
+            DisconnectAllEnds(SessionPage(), client)
+        End Using
+        ' The same row again, now in a window: its name carries the listener's port.
+        Listener = New TcpListener(IPAddress.Loopback, CInt(Node.Text.Substring(3)))
+        Listener.Start()
+        Main.TreeView1.SelectedNode = Node
+        cMenuFunctions.X600ToolStripMenuItem()
+        WaitFor(Function() Listener.Pending)
+        Using client As TcpClient = Listener.AcceptTcpClient()
+            Listener.Stop()
+            DisconnectAllEnds(Application.OpenForms.Cast(Of Form).First(Function(f) TypeOf f Is rdpForm AndAlso f.Tag = Node.FullPath), client)
         End Using
     End Sub
 

@@ -44,15 +44,6 @@ Public Class RdpTests
              $"({id}, 'Connection', '{name}', 'about {name}', '{credentials}', '127.0.0.1', 'false', 'false', '{inherit}', '1024', '768', '{port}', '{separate}', 2, {id}, 'RDP')")
     End Sub
 
-    Private Shared Sub PumpUntil(done As Func(Of Boolean))
-        Dim limit As Date = Date.Now.AddSeconds(5)
-        While Not done() And Date.Now < limit
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Assert.True(done())
-    End Sub
-
     ''' <summary>
     ''' Accepts the next client and returns the user name of its mstshash cookie. A client that closes
     ''' without sending (the SSH tunnel's port probes) is passed over.

@@ -74,6 +74,23 @@ Public Class SessionsTests
     End Sub
 
     <Fact>
+    Public Sub LogoffButtons_OnAPuttyTab_ListNothing()
+        ' A PuTTY session's page holds its terminal TextBox, not an RDP client.
+        Dim tab As New TabPage("raw16")
+        tab.Controls.Add(New TextBox With {.Multiline = True})
+        Main.TabControl1.TabPages.Add(tab)
+        Main.TabControl1.SelectedTab = tab
+        Try
+            GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main.Logoff, {EventArgs.Empty})
+            Main.LogoffUser.PerformButtonClick()
+            Assert.Empty(Main.LogoffMenu.MenuItems)
+            Assert.Empty(Main.LogoffUser.DropDownItems)
+        Finally
+            Main.TabControl1.TabPages.Remove(tab)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ServerWithNoSessionsFile_ShowsUnableToEnumerateAndListsNothing()
         SessionsFile("srv17")
         ' The message box is modal: a timer running inside its loop closes it.

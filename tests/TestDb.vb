@@ -3,7 +3,7 @@ Imports System.Data.SQLite
 
 ''' <summary>
 ''' Points the program's default Main form at a fresh data folder with a new mrd.db, as Main_Load
-''' does at the first start, and reads rows back for the checks.
+''' does at the first start, and reads rows back for the checks; PumpUntil lets the UI's timers run.
 ''' </summary>
 Public Module TestDb
     Public ReadOnly Property Main As MyRemoteDesktop.Main
@@ -29,6 +29,16 @@ Public Module TestDb
                 command.ExecuteNonQuery()
             End Using
         End Using
+    End Sub
+
+    ''' <summary>Pumps the UI messages (timers, posted calls) until done holds, for 5 seconds at most.</summary>
+    Public Sub PumpUntil(done As Func(Of Boolean))
+        Dim limit As Date = Date.Now.AddSeconds(5)
+        While Not done() And Date.Now < limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        Assert.True(done())
     End Sub
 
     Public Function Query(sql As String) As DataTable

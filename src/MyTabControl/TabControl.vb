@@ -45,7 +45,7 @@ Public Class TabControl
             If e.Button = Windows.Forms.MouseButtons.Right Then
                 ' Select new Tab, if clicked
                 Dim r As Rectangle
-                For i = 0 To Me.TabCount - 0
+                For i = 0 To Me.TabCount - 1
                     r = Me.GetTabRect(i)
                     If e.X >= r.X AndAlso e.X <= (r.X + r.Width) Then
                         If e.Y >= r.Y AndAlso e.Y <= (r.Y + r.Height) Then
@@ -81,7 +81,7 @@ Public Class TabControl
                 Else
                     Dim r As Rectangle
                     ' The loop starts at 1, so the overview tab can never be closed from here.
-                    For i = 1 To Me.TabCount - 0
+                    For i = 1 To Me.TabCount - 1
                         r = Me.GetTabRect(i)
                         ' The hit box is 16 pixels wide and matches the image drawn at (Right -
                         ' 18, Y + 2). For a tab spanning X 100 to 200, clicks from X 182 to 198
@@ -155,6 +155,8 @@ Public Class TabControl
 
         e.Graphics.ResetTransform()
         bx.Dispose()
+        br.Dispose()
+        sf.Dispose()
 
     End Sub
 
@@ -210,10 +212,9 @@ Public Class TabControl
                 ' Only Move is offered: Mono hands GiveFeedback the first effect offered, not the
                 ' one DragOver sets, and Copy would show as refused.
                 DoDragDrop(tp, DragDropEffects.Move)
+                DragStartPosition = Point.Empty
             End If
         End If
-
-        DragStartPosition = Point.Empty
 
         ovFunctions.ovReIndex()
         ovFunctions.ovUpdate()
