@@ -42,10 +42,10 @@ Public Class ConnectionSettings
             credential = CredentialName(row("Credentials").ToString)
         End If
         If Protocol.SelectedIndex < 0 Then Protocol.SelectedIndex = 0
-        If Resolution.SelectedIndex < 0 Then Resolution.SelectedIndex = Resolution.FindStringExact(My.Config.Resolution)
-        If Audio.SelectedIndex < 0 Then Audio.SelectedIndex = Array.IndexOf(AudioValues, My.Config.Audio)
-        If Colors.SelectedIndex < 0 Then Colors.SelectedIndex = Array.IndexOf(ColorValues, My.Config.Colors)
-        If Keyboard.SelectedIndex < 0 Then Keyboard.SelectedIndex = CInt(Val(My.Config.Keyboard))
+        If Resolution.SelectedIndex < 0 Then Resolution.SelectedIndex = Resolution.FindStringExact(My.Settings.Resolution)
+        If Audio.SelectedIndex < 0 Then Audio.SelectedIndex = Array.IndexOf(AudioValues, My.Settings.Audio)
+        If Colors.SelectedIndex < 0 Then Colors.SelectedIndex = Array.IndexOf(ColorValues, My.Settings.Colors)
+        If Keyboard.SelectedIndex < 0 Then Keyboard.SelectedIndex = CInt(Val(My.Settings.Keyboard))
         If Not SeparateWindowTrue.Checked Then SeparateWindowFalse.Checked = True
         FillCredentials(Credentials, credential)
     End Sub

@@ -14,7 +14,7 @@ Public Class Defaults
         ' main window at (100,100) sized 800x600 puts it at (300,250).
         SetDesktopLocation(CInt(Main.Location.X + Main.Size.Width / 4), _
                            CInt(Main.Location.Y + Main.Size.Height / 4))
-        With My.Config
+        With My.Settings
             RdpPort.Text = .RDPPort
             ConnectToConsole.Checked = CBool(.Console)
             InheritCredentials.Checked = CBool(.Inherit)
@@ -133,7 +133,7 @@ Public Class Defaults
                 End If
             End If
         End If
-        With My.Config
+        With My.Settings
             .RDPPort = RdpPort.Text
             ' Booleans are stored as lowercase "true" or "false", which CBool reads back on load.
             .Console = ConnectToConsole.Checked.ToString().ToLower()

@@ -75,7 +75,7 @@ Public Class Main
             'New Connection
             If (QuickConnect = True) Then
                 'Quick Connection
-                Select Case My.MyConfigProperty.Config.FullScreen.ToLower()
+                Select Case My.MySettingsProperty.Settings.FullScreen.ToLower()
                     ' Only the lower-cased values "true" and "false" match. Any other FullScreen
                     ' value opens nothing.
                     Case "true"
@@ -144,7 +144,7 @@ Public Class Main
                         ' Any failure while reading the row, such as a missing AutoSize or
                         ' separatewindow column, falls back to the FullScreen default: a window or
                         ' a tab.
-                        If My.MyConfigProperty.Config.FullScreen.ToLower = "true" Then
+                        If My.MySettingsProperty.Settings.FullScreen.ToLower = "true" Then
                             ConnectRDP.ConnectNewForm(False, Nothing, "", "", Autosize)
                         Else
                             ConnectRDP.ConnectTab(False, Nothing)
@@ -354,7 +354,7 @@ Public Class Main
         ' value that Main_Move keeps.
         If Me.WindowState = Windows.Forms.FormWindowState.Normal Then
             NormalSize = Me.Size
-            Me.Location = My.MyConfigProperty.Config.Location
+            Me.Location = My.MySettingsProperty.Settings.Location
         End If
     End Sub
     Private Sub Main_Load(sender As System.Object, e As EventArgs) Handles MyBase.Load
@@ -394,7 +394,7 @@ Public Class Main
 
         ' Writes Config.xml under the roaming AppData folder if it is absent.
         If FileExists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\My Remote Desktop\Config.xml") = False Then
-            My.MyConfig.Save()
+            My.MySettings.Save()
         End If
 
 
@@ -423,7 +423,7 @@ Public Class Main
         QuickConnectCredentialsLoad()
 
         ' Under Mono, showing reports the window's first position, which would replace the saved one.
-        Dim SavedLocation As Point = My.MyConfigProperty.Config.Location
+        Dim SavedLocation As Point = My.MySettingsProperty.Settings.Location
         Me.Show()
         Me.Location = SavedLocation
 
@@ -443,7 +443,7 @@ Public Class Main
     Private Sub Main_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         'Save Config settings
 
-        Dim cfg As My.MyConfig = My.MyConfigProperty.Config
+        Dim cfg As My.MySettings = My.MySettingsProperty.Settings
 
         ' Saves NormalSize rather than Size, so a maximized window saves its restored size.
         cfg.FormSize = NormalSize
@@ -463,16 +463,16 @@ Public Class Main
         ' This only drops the local reference. Save writes the shared config object.
         cfg = Nothing
         Me.Show()
-        My.MyConfig.Save()
+        My.MySettings.Save()
         Me.Hide()
     End Sub
     Private Sub Main_Move(sender As Object, e As EventArgs) Handles Me.Move
-        My.MyConfigProperty.Config.Location = Me.Location
+        My.MySettingsProperty.Settings.Location = Me.Location
     End Sub
     Private Sub Main_ResizeEnd(sender As Object, e As EventArgs) Handles Me.ResizeEnd
         If Me.WindowState = Windows.Forms.FormWindowState.Normal Then
             NormalSize = Me.Size
-            Me.Location = My.MyConfigProperty.Config.Location
+            Me.Location = My.MySettingsProperty.Settings.Location
         End If
 
     End Sub
@@ -482,13 +482,13 @@ Public Class Main
         Try
             ' If the file is missing or unreadable, defaults are saved and loaded again. A second
             ' failure is not caught.
-            My.MyConfig.Load()
+            My.MySettings.Load()
         Catch
-            My.MyConfig.Save()
-            My.MyConfig.Load()
+            My.MySettings.Save()
+            My.MySettings.Load()
         End Try
 
-        With My.MyConfigProperty.Config
+        With My.MySettingsProperty.Settings
             ' A window saved as minimized opens Normal at the saved size and place.
             If .WindowState = Windows.Forms.FormWindowState.Minimized Then
                 Me.WindowState = Windows.Forms.FormWindowState.Normal
@@ -530,7 +530,7 @@ Public Class Main
             End If
             ' DockChange toggles, and AutoHide is still False here, so this call collapses the
             ' tree panel.
-            If My.MyConfigProperty.Config.ConnectionsPinned = "true" Then
+            If My.MySettingsProperty.Settings.ConnectionsPinned = "true" Then
                 DockChange()
             End If
 
@@ -543,11 +543,11 @@ Public Class Main
     Private Sub GetXMLPath()
         'Check that Config.xml contains a path to saved connection files
         'If not (Default) use application.startuppath 
-        If My.MyConfigProperty.Config.XMLPath = Nothing Then
+        If My.MySettingsProperty.Settings.XMLPath = Nothing Then
             ' The trailing backslash is required because file names are appended directly.
             XMLConfigFilePath = Application.StartupPath + "\"
         Else
-            XMLConfigFilePath = My.MyConfigProperty.Config.XMLPath
+            XMLConfigFilePath = My.MySettingsProperty.Settings.XMLPath
         End If
     End Sub
     ''' <summary>
@@ -1164,7 +1164,7 @@ Public Class Main
 
             pControlPadding.Left = 0
             Panel1.SendToBack()
-            My.MyConfigProperty.Config.ConnectionsPinned = "false"
+            My.MySettingsProperty.Settings.ConnectionsPinned = "false"
             pControlLocation.X = Logoff.Location.X - 22
 
         Else
@@ -1181,7 +1181,7 @@ Public Class Main
 
             pControlPadding.Left = 22
 
-            My.MyConfigProperty.Config.ConnectionsPinned = "true"
+            My.MySettingsProperty.Settings.ConnectionsPinned = "true"
 
             pControlLocation.X = Logoff.Location.X + 22
         End If
@@ -1190,7 +1190,7 @@ Public Class Main
     End Sub
     Private Sub PinnedLabel_MouseHover(sender As Object, e As EventArgs) Handles PinnedLabel.MouseEnter
         ' ConnectionsPinnedNoMouseOver turns off expanding on hover.
-        If My.MyConfigProperty.Config.ConnectionsPinnedNoMouseOver = True Then
+        If My.MySettingsProperty.Settings.ConnectionsPinnedNoMouseOver = True Then
         Else
             If AutoHide = True Then
                 ' Expands over the tabs to the saved width plus the 22 pixel strip. DockTimer

@@ -33,16 +33,16 @@ Public Class UpdateCheck
     End Sub
 
     Private Sub BetaCheck()
-        If CBool(My.Config.BetaUpdates) = False Then
+        If CBool(My.Settings.BetaUpdates) = False Then
             'Check and Update URL
-            CheckUpdateURL = My.Config.UpdateServer & "version.txt"
-            UpdateURL = My.Config.UpdateServer & "mrdsetup.exe"
+            CheckUpdateURL = My.Settings.UpdateServer & "version.txt"
+            UpdateURL = My.Settings.UpdateServer & "mrdsetup.exe"
             BrowserAgent = "My Remote Desktop " & My.Application.Info.Version.ToString
             BetaUpdates.Visible = False
         Else
             'Check and Update URL
-            CheckUpdateURL = My.Config.UpdateServer & "beta/version.txt"
-            UpdateURL = My.Config.UpdateServer & "beta/mrdsetup.exe"
+            CheckUpdateURL = My.Settings.UpdateServer & "beta/version.txt"
+            UpdateURL = My.Settings.UpdateServer & "beta/mrdsetup.exe"
             BetaUpdates.Visible = True
             BrowserAgent = "My Remote Desktop " & My.Application.Info.Version.ToString & " Beta"
         End If

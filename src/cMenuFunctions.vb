@@ -64,7 +64,7 @@ Public Class cMenuFunctions
         ConnectionSettings.ConName.Text = "New Connection"
 
         ' New connections take their defaults from the stored configuration.
-        Dim con = My.Config
+        Dim con = My.Settings
         ConnectionSettings.Port.Text = con.RDPPort
         ConnectionSettings.Console.Checked = con.Console
         ConnectionSettings.Inherit.Checked = con.Inherit

@@ -109,7 +109,7 @@ Public Class ConnectRDP
             TempFormTT = "*" + Main.QuickConnectServer.Text
             TempFormText = Main.QuickConnectServer.Text
 
-            Select Case My.Config.Resolution
+            Select Case My.Settings.Resolution
                 Case "640 x 480"
                     ResX = "640"
                     ResY = "480"
@@ -142,7 +142,7 @@ Public Class ConnectRDP
 
             FormsCollection.Forms.Add(rdpForm)
             rdpForm.Text = TempFormTT
-            If CBool(My.Config.AutoSize) Then
+            If CBool(My.Settings.AutoSize) Then
                 rdpForm.Width = Screen.PrimaryScreen.Bounds.Width
                 rdpForm.Height = Screen.PrimaryScreen.Bounds.Height
                 screenSize.Width = rdpForm.Width
@@ -330,7 +330,7 @@ Public Class ConnectRDP
             Try
                 Connect_Port = Convert.ToInt32(reader("Port"))
             Catch ex As Exception
-                Connect_Port = My.Config.RDPPort
+                Connect_Port = My.Settings.RDPPort
             End Try
             Select Case reader("InheritCredentials")
                 Case "true"
@@ -355,32 +355,32 @@ Public Class ConnectRDP
             Try
                 Connect_Separate_Window = Convert.ToBoolean(reader("SeparateWindow"))
             Catch ex As Exception
-                Connect_Separate_Window = My.Config.FullScreen
+                Connect_Separate_Window = My.Settings.FullScreen
             End Try
             Try
                 Connect_AutoSize = Convert.ToBoolean(reader("AutoSize"))
             Catch ex As Exception
-                Connect_AutoSize = My.Config.AutoSize
+                Connect_AutoSize = My.Settings.AutoSize
             End Try
             Try
                 Connect_LocalDrives = Convert.ToBoolean(reader("LocalDrives"))
             Catch ex As Exception
-                Connect_LocalDrives = My.Config.LocalDrives
+                Connect_LocalDrives = My.Settings.LocalDrives
             End Try
             Try
                 Connect_Printer = Convert.ToBoolean(reader("Printer"))
             Catch ex As Exception
-                Connect_Printer = My.Config.Printer
+                Connect_Printer = My.Settings.Printer
             End Try
             Try
                 Connect_Serial = Convert.ToBoolean(reader("Serial"))
             Catch ex As Exception
-                Connect_Serial = My.Config.Serial
+                Connect_Serial = My.Settings.Serial
             End Try
             Try
                 Connect_SmartCard = Convert.ToBoolean(reader("SmartCard"))
             Catch ex As Exception
-                Connect_SmartCard = My.Config.SmartCard
+                Connect_SmartCard = My.Settings.SmartCard
             End Try
             Try
                 Select Case reader("Audio")
@@ -396,7 +396,7 @@ Public Class ConnectRDP
                         Connect_AudioSetting = 2
                 End Select
             Catch ex As Exception
-                Select Case My.Config.Audio
+                Select Case My.Settings.Audio
                     Case "true"
                         Connect_AudioSetting = 0
                     Case "false"
@@ -412,12 +412,12 @@ Public Class ConnectRDP
             Try
                 Connect_Clipboard = Convert.ToBoolean(reader("ClipBoard"))
             Catch ex As Exception
-                Connect_Clipboard = My.Config.Clipboard
+                Connect_Clipboard = My.Settings.Clipboard
             End Try
             Try
                 Connect_Color = Convert.ToInt32(reader("colors"))
             Catch ex As Exception
-                Connect_Color = My.Config.Colors
+                Connect_Color = My.Settings.Colors
             End Try
             Try
                 Connect_ResX = reader("ResolutionX")
@@ -428,7 +428,7 @@ Public Class ConnectRDP
             Try
                 Connect_keyboard = Convert.ToInt32(reader("keyboard"))
             Catch ex As Exception
-                Connect_keyboard = My.Config.Keyboard
+                Connect_keyboard = My.Settings.Keyboard
             End Try
             Try
                 Select Case reader("DesktopBackground")
@@ -438,7 +438,7 @@ Public Class ConnectRDP
                         Connect_DesktopBackground = 0
                 End Select
             Catch ex As Exception
-                Select Case My.Config.DesktopBackground
+                Select Case My.Settings.DesktopBackground
                     Case "false"
                         Connect_DesktopBackground = 1
                     Case "true"
@@ -453,7 +453,7 @@ Public Class ConnectRDP
                         Connect_ShowContentsWhenDragging = 0
                 End Select
             Catch ex As Exception
-                Select Case My.Config.ShowContentsDrag
+                Select Case My.Settings.ShowContentsDrag
                     Case "false"
                         Connect_ShowContentsWhenDragging = 2
                     Case "true"
@@ -469,7 +469,7 @@ Public Class ConnectRDP
                         Connect_Themes = 0
                 End Select
             Catch ex As Exception
-                Select Case My.Config.Themes
+                Select Case My.Settings.Themes
                     Case "false"
                         Connect_Themes = 8
                     Case "true"
@@ -485,7 +485,7 @@ Public Class ConnectRDP
                         Connect_BitmapCaching = 1
                 End Select
             Catch ex As Exception
-                Select Case My.Config.BitmapCaching
+                Select Case My.Settings.BitmapCaching
                     Case "false"
                         Connect_BitmapCaching = 0
                     Case "true"
@@ -499,7 +499,7 @@ Public Class ConnectRDP
         cn.Close()
         RdpClient.CredGuid = Connect_Credentials
         If Connect_Color = 0 Then
-            Select Case My.Config.Colors
+            Select Case My.Settings.Colors
                 Case 8
                     Connect_Color = 8
                 Case 15
@@ -612,7 +612,7 @@ Public Class ConnectRDP
         Dim randGen As New Random(CInt(DateTime.Now.Ticks Mod Int32.MaxValue)) 'seed with the current time
         Dim rand_port = randGen.Next(10000, 32001)
 
-        Dim myconfig As My.MyConfig = My.Config
+        Dim myconfig As My.MySettings = My.Settings
         Connect_Console = Convert.ToBoolean(myconfig.Console)
         Connect_LocalDrives = Convert.ToBoolean(myconfig.LocalDrives)
         Connect_Serial = Convert.ToBoolean(myconfig.Serial)
@@ -739,7 +739,7 @@ Public Class ConnectRDP
         End If
 
         If Connect_Color = 0 Then
-            Select Case My.Config.Colors
+            Select Case My.Settings.Colors
                 Case 8
                     Connect_Color = 8
                 Case 15

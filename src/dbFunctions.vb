@@ -266,7 +266,7 @@ Public Class dbFunctions
                 Dim strSmartCard As String = "false"
                 ' The port defaults to the application's RDPPort setting rather than a fixed
                 ' number.
-                Dim strPort As String = My.Config.RDPPort
+                Dim strPort As String = My.Settings.RDPPort
                 Dim strSeparateWindow As String = "false"
                 Dim strclipboard As String = "true"
                 Dim strbitsperpixel As String = "16"

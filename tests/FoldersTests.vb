@@ -134,7 +134,7 @@ Public Class FoldersTests
     Public Sub TreeMenuNewConnection_KeepsProgramDefaults()
         NewDataFolder()
         Main.Reload.PerformClick()
-        Dim config = MyRemoteDesktop.My.MyConfig.Default
+        Dim config = MyRemoteDesktop.My.MySettings.Default
         Dim saved = {config.Resolution, config.Audio, config.Colors, config.Console}
         Try
             config.Resolution = "800 x 600"

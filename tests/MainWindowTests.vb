@@ -87,7 +87,7 @@ Public Class MainWindowTests
         defaults.XonTABS.Checked = True
         defaults.XMLPathDir.Text = newFolder
         defaults.OK.PerformClick()
-        Assert.Equal("3390", MyRemoteDesktop.My.MyConfig.Default.RDPPort)
+        Assert.Equal("3390", MyRemoteDesktop.My.MySettings.Default.RDPPort)
         Assert.Equal(TabDrawMode.OwnerDrawFixed, Main.TabControl1.DrawMode)
         Assert.True(File.Exists(Path.Combine(newFolder, "mrd.db")))
         ' The moved file is read and written at once: a new connection lands in it.
@@ -117,10 +117,10 @@ Public Class MainWindowTests
         Dim width As Integer = Main.Panel1.Width
         ClickPin()
         Assert.Equal(22, Main.Panel1.Width)
-        Assert.Equal("true", MyRemoteDesktop.My.MyConfig.Default.ConnectionsPinned)
+        Assert.Equal("true", MyRemoteDesktop.My.MySettings.Default.ConnectionsPinned)
         ClickPin()
         Assert.Equal(width, Main.Panel1.Width)
-        Assert.Equal("false", MyRemoteDesktop.My.MyConfig.Default.ConnectionsPinned)
+        Assert.Equal("false", MyRemoteDesktop.My.MySettings.Default.ConnectionsPinned)
 
         Main.TreeView1.SelectedPath = "Connections"
         CType(Main.TreeView1.SelectedNode, MyRemoteDesktop.TreeNode).Description = "the root"

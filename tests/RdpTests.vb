@@ -25,7 +25,7 @@ Public Class RdpTests
         AddConnection(5, "win01", "g-alice", "false", "true")
         TreeViewLoad.CredentialsLoadSQL()
         TreeViewLoad.ConnectionsLoadSQL()
-        Dim config = MyRemoteDesktop.My.MyConfigProperty.Config
+        Dim config = MyRemoteDesktop.My.MySettingsProperty.Settings
         config.FullScreen = "false"
         config.RDPPort = CStr(port)
     End Sub

@@ -40,16 +40,16 @@ Public Class StartTests
         Dim home As String = Path.Combine(Path.GetTempPath(), "mrdcfg-" & Guid.NewGuid().ToString("N"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", home)
         Try
-            Dim config = MyRemoteDesktop.My.MyConfig.Default
+            Dim config = MyRemoteDesktop.My.MySettings.Default
             config.FormSize = New Drawing.Size(812, 611)
             config.Location = New Drawing.Point(40, 50)
             config.FullScreen = "true"
             config.InfoCheckbox = "True"
-            MyRemoteDesktop.My.MyConfig.Save()
+            MyRemoteDesktop.My.MySettings.Save()
             config.FormSize = New Drawing.Size(1, 1)
             config.FullScreen = "false"
             config.InfoCheckbox = "False"
-            MyRemoteDesktop.My.MyConfig.Load()
+            MyRemoteDesktop.My.MySettings.Load()
             Assert.Equal(New Drawing.Size(812, 611), config.FormSize)
             Assert.Equal(New Drawing.Point(40, 50), config.Location)
             Assert.Equal("true", config.FullScreen)

@@ -69,8 +69,8 @@ Public Class UpdateTests
         Directory.CreateDirectory(temp)
         Environment.SetEnvironmentVariable("TEMP", temp)
         RootVersion = New Version(Current.Major, Current.Minor, Current.Build + 1, 0).ToString
-        MyRemoteDesktop.My.MyConfig.Default.UpdateServer = Server
-        MyRemoteDesktop.My.MyConfig.Default.BetaUpdates = "false"
+        MyRemoteDesktop.My.MySettings.Default.UpdateServer = Server
+        MyRemoteDesktop.My.MySettings.Default.BetaUpdates = "false"
         Dim window As New UpdateCheck
         window.Show()
         PumpUntil(Function() window.Upgrade.Enabled)
@@ -117,8 +117,8 @@ Public Class UpdateTests
 
     ''' <summary>Runs the start's check as Main_Load does and waits for Main.Updates.</summary>
     Private Shared Function CheckAtStart(server As String, Optional beta As String = "false") As Integer
-        MyRemoteDesktop.My.MyConfig.Default.UpdateServer = server
-        MyRemoteDesktop.My.MyConfig.Default.BetaUpdates = beta
+        MyRemoteDesktop.My.MySettings.Default.UpdateServer = server
+        MyRemoteDesktop.My.MySettings.Default.BetaUpdates = beta
         MyRemoteDesktop.Main.Updates = 0
         MyRemoteDesktop.My.MyProject.Forms.UpdateCheck.CheckForUpdatesAppLoad()
         Dim waited As Stopwatch = Stopwatch.StartNew()

@@ -5,10 +5,10 @@ Namespace My
     
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "8.0.0.0"),  _
      Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-    Friend NotInheritable Class MyConfig
+    Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
         
-        Private Shared defaultInstance As MyConfig = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MyConfig()),MyConfig)
+        Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings()),MySettings)
         
 #Region "My.Settings Auto-Save Functionality"
 #If _MyType = "WindowsForms" Then
@@ -25,7 +25,7 @@ Namespace My
 #End If
 #End Region
         
-        Public Shared ReadOnly Property [Default]() As MyConfig
+        Public Shared ReadOnly Property [Default]() As MySettings
             Get
                 
 #If _MyType = "WindowsForms" Then
@@ -401,7 +401,7 @@ Namespace My
 
             Dim Root As Xml.XmlNode = newxml.SelectSingleNode("/configuration")
 
-            With MyConfigProperty.Config
+            With MySettingsProperty.Settings
                 Dim FormSize As Xml.XmlNode = newxml.CreateElement("setting")
                 Dim FormSizeName As Xml.XmlAttribute = newxml.CreateAttribute("name")
                 FormSizeName.Value = "FormSize"
@@ -694,120 +694,120 @@ Namespace My
                             Dim array = Split(setting.FirstChild.InnerText, ",")
                             Dim ConfigValue As Size = New Size(CInt(array(0)), CInt(array(1)))
 
-                            Config.FormSize = ConfigValue
+                            Settings.FormSize = ConfigValue
                         Case "WindowState"
                             Dim ConfigValue = setting.FirstChild.InnerText
 
-                            Config.WindowState = ConfigValue
+                            Settings.WindowState = ConfigValue
                         Case "SplitterDistance"
                             Dim ConfigValue = setting.FirstChild.InnerText
 
-                            Config.SplitterDistance = ConfigValue
+                            Settings.SplitterDistance = ConfigValue
                         Case "RDPPort"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.RDPPort = ConfigValue
+                            Settings.RDPPort = ConfigValue
                         Case "Console"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Console = ConfigValue
+                            Settings.Console = ConfigValue
                         Case "Inherit"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Inherit = ConfigValue
+                            Settings.Inherit = ConfigValue
                         Case "LocalDrives"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.LocalDrives = ConfigValue
+                            Settings.LocalDrives = ConfigValue
                         Case "Printer"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Printer = ConfigValue
+                            Settings.Printer = ConfigValue
                         Case "Serial"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Serial = ConfigValue
+                            Settings.Serial = ConfigValue
                         Case "Audio"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Audio = ConfigValue
+                            Settings.Audio = ConfigValue
                         Case "SmartCard"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.SmartCard = ConfigValue
+                            Settings.SmartCard = ConfigValue
                         Case "Resolution"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Resolution = ConfigValue
+                            Settings.Resolution = ConfigValue
                         Case "FullScreen"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.FullScreen = ConfigValue
+                            Settings.FullScreen = ConfigValue
                         Case "AutoSize"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.AutoSize = ConfigValue
+                            Settings.AutoSize = ConfigValue
                         Case "XMLPath"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.XMLPath = ConfigValue
+                            Settings.XMLPath = ConfigValue
                         Case "Clipboard"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Clipboard = ConfigValue
+                            Settings.Clipboard = ConfigValue
                         Case "Colors"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Colors = ConfigValue
+                            Settings.Colors = ConfigValue
                         Case "Keyboard"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Keyboard = ConfigValue
+                            Settings.Keyboard = ConfigValue
                         Case "DesktopBackground"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.DesktopBackground = ConfigValue
+                            Settings.DesktopBackground = ConfigValue
                         Case "ShowContentsDrag"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.ShowContentsDrag = ConfigValue
+                            Settings.ShowContentsDrag = ConfigValue
                         Case "Themes"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Themes = ConfigValue
+                            Settings.Themes = ConfigValue
                         Case "Bitmapcaching"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.Bitmapcaching = ConfigValue
+                            Settings.Bitmapcaching = ConfigValue
                         Case "InfoCheckbox"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.InfoCheckbox = ConfigValue
+                            Settings.InfoCheckbox = ConfigValue
                         Case "Location"
                             Dim array = Split(setting.FirstChild.InnerText, ",")
                             Dim ConfigValue As Point = New Point(CInt(array(0)), CInt(array(1)))
 
-                            Config.Location = ConfigValue
+                            Settings.Location = ConfigValue
                         Case "XonTABS"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.XonTABS = ConfigValue
+                            Settings.XonTABS = ConfigValue
                         Case "ConnectionsPinned"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.ConnectionsPinned = ConfigValue
+                            Settings.ConnectionsPinned = ConfigValue
                         Case "ConnectionsPinnedNoMouseOver"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.ConnectionsPinnedNoMouseOver = ConfigValue
+                            Settings.ConnectionsPinnedNoMouseOver = ConfigValue
                         Case "BetaUpdates"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.BetaUpdates = ConfigValue
+                            Settings.BetaUpdates = ConfigValue
                         Case "UpdateServer"
                             Dim ConfigValue As String = setting.FirstChild.InnerText
 
-                            Config.UpdateServer = ConfigValue
+                            Settings.UpdateServer = ConfigValue
                     End Select
                 Next
         End Sub
@@ -819,11 +819,11 @@ Namespace My
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
      Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
-    Friend Module MyConfigProperty
+    Friend Module MySettingsProperty
         
-        Friend ReadOnly Property Config() As Global.MyRemoteDesktop.My.MyConfig
+        Friend ReadOnly Property Settings() As Global.MyRemoteDesktop.My.MySettings
             Get
-                Return Global.MyRemoteDesktop.My.MyConfig.Default
+                Return Global.MyRemoteDesktop.My.MySettings.Default
             End Get
         End Property
     End Module

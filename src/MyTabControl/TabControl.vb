@@ -164,7 +164,7 @@ Public Class TabControl
     Private Sub me_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.SelectedIndexChanged
 
         'check if Info is disabled
-        If My.MyConfigProperty.Config.InfoCheckbox = "false" Then
+        If My.MySettingsProperty.Settings.InfoCheckbox = "false" Then
             Exit Sub
         End If
 
