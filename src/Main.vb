@@ -1255,18 +1255,11 @@ Public Class Main
         Dim username As String
         Dim password As String
         ' Only domain, username and password are used below.
-        Dim usercredentials As String = 1
-        Dim encryptpassword As String = 1
-        Dim resx As String = 1
-        Dim resy As String = 1
-        Dim timeout As String = 1
-        Dim inactivity As String = 1
-        Dim clientname As String = 1
-        Dim bpp As String = 1
+        Dim blank As String = ""
 
-        ConnectRDP.pGetCredentials(myGuid, usercredentials, domain, username, password, encryptpassword, resx, resy, timeout, inactivity, clientname, bpp)
+        ConnectRDP.pGetCredentials(myGuid, blank, username, password, domain, blank, blank, blank, blank, blank, blank, blank)
         Try
-            Dim im As Impersonate = New Impersonate(domain, username, password)
+            Dim im As Impersonate = New Impersonate(username, password, domain)
             ' EndImpersonation sits in Finally, so the identity reverts even if enumeration
             ' throws. Any error is shown and leaves mySessions as Nothing.
             im.BeginImpersonation()
@@ -1299,20 +1292,13 @@ Public Class Main
         Dim domain As String
         Dim username As String
         Dim password As String
-        Dim usercredentials As String = 1
-        Dim encryptpassword As String = 1
-        Dim resx As String = 1
-        Dim resy As String = 1
-        Dim timeout As String = 1
-        Dim inactivity As String = 1
-        Dim clientname As String = 1
-        Dim bpp As String = 1
-        ConnectRDP.pGetCredentials(myGuid, usercredentials, domain, username, password, encryptpassword, resx, resy, timeout, inactivity, clientname, bpp)
+        Dim blank As String = ""
+        ConnectRDP.pGetCredentials(myGuid, blank, username, password, domain, blank, blank, blank, blank, blank, blank, blank)
         ' Element 0 is the session id, so a colon inside the user name does not affect it.
         Dim myarray() As String = Split(e.ClickedItem.Text, ":")
 
         Try
-            Dim im As Impersonate = New Impersonate(domain, username, password)
+            Dim im As Impersonate = New Impersonate(username, password, domain)
             im.BeginImpersonation()
             Try
                 TS.RDPUtility.LogoffSession(myRDPForm.Server, myarray(0))
@@ -1345,18 +1331,11 @@ Public Class Main
         Dim domain As String
         Dim username As String
         Dim password As String
-        Dim usercredentials As String = 1
-        Dim encryptpassword As String = 1
-        Dim resx As String = 1
-        Dim resy As String = 1
-        Dim timeout As String = 1
-        Dim inactivity As String = 1
-        Dim clientname As String = 1
-        Dim bpp As String = 1
+        Dim blank As String = ""
 
-        ConnectRDP.pGetCredentials(myGuid, usercredentials, domain, username, password, encryptpassword, resx, resy, timeout, inactivity, clientname, bpp)
+        ConnectRDP.pGetCredentials(myGuid, blank, username, password, domain, blank, blank, blank, blank, blank, blank, blank)
         Try
-            Dim im As Impersonate = New Impersonate(domain, username, password)
+            Dim im As Impersonate = New Impersonate(username, password, domain)
             im.BeginImpersonation()
             Try
                 mySessions = t.GetServerSessions(myRDPForm.Server)

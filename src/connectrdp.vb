@@ -9,18 +9,18 @@ Public Class ConnectRDP
         Dim UserSID As String = SHA1.UserSID()
         Dim hash As String = "SHA1"
         Dim iterations As Integer = 2
-        Dim salt As String = "@1B2c3D4e5F6g7H8" '16 chars
+        Dim initVector As String = "@1B2c3D4e5F6g7H8" '16 chars
         Dim keysize As Integer = 256
         Dim TempPassword As String
-        Dim TempPrivateKey As String
+        Dim TempGatewayPassword As String
         Dim TempCredentialsName As String = ""
         If CredentialsGuid <> "00000000-0000-0000-0000-000000000000" Then
-            ConnectionSettings.GetCredentials(CredentialsGuid, TempCredentialsName, CredentialsUsername, TempPassword, CredentialsDomain, CredentialsUseSSH, CredentialsSSHSettings, GatewayHostname, GatewayUsername, TempPrivateKey, GatewayDomain, UseGateway)
+            ConnectionSettings.GetCredentials(CredentialsGuid, TempCredentialsName, CredentialsUsername, TempPassword, CredentialsDomain, CredentialsUseSSH, CredentialsSSHSettings, GatewayHostname, GatewayUsername, TempGatewayPassword, GatewayDomain, UseGateway)
             If TempPassword <> "" Then
-                CredentialsPassword = SHA1.Decrypt(TempPassword, Username, UserSID, hash, iterations, salt, keysize)
+                CredentialsPassword = SHA1.Decrypt(TempPassword, Username, UserSID, hash, iterations, initVector, keysize)
             End If
-            If TempPrivateKey <> "" Then
-                GatewayPassword = SHA1.Decrypt(TempPrivateKey, Username, UserSID, hash, iterations, salt, keysize)
+            If TempGatewayPassword <> "" Then
+                GatewayPassword = SHA1.Decrypt(TempGatewayPassword, Username, UserSID, hash, iterations, initVector, keysize)
             End If
         Else
             CredentialsUsername = ""
@@ -36,10 +36,10 @@ Public Class ConnectRDP
         Dim UserSID As String = SHA1.UserSID()
         Dim hash As String = "SHA1"
         Dim iterations As Integer = 2
-        Dim salt As String = "@1B2c3D4e5F6g7H8" '16 chars
+        Dim initVector As String = "@1B2c3D4e5F6g7H8" '16 chars
         Dim keysize As Integer = 256
 
-        PW = SHA1.Decrypt(SSHSettings, Username, UserSID, hash, iterations, salt, keysize)
+        PW = SHA1.Decrypt(SSHSettings, Username, UserSID, hash, iterations, initVector, keysize)
         Dim sshsplit As String() = PW.Split(":") '0=host,1=port,2=username,3 to the last but one=password (may hold colons),last=prompt to change
         sshHost = sshsplit(0)
         sshPort = sshsplit(1)
@@ -58,15 +58,15 @@ Public Class ConnectRDP
         'RDP Client
         Dim RDPClient As New myRdpClient
         Dim TempTabTT As String
-        Dim TempTabParent As String
+        Dim TempTabServer As String
         If reconnect = True Then
             ReconnectParent.controls.add(rdpclient) 'add rdpclient to tabpage
-            TempTabParent = ReconnectParent.text.remove(0, 1) 'remove *'s
+            TempTabServer = ReconnectParent.text.remove(0, 1) 'remove *'s
             TempTabTT = ReconnectParent.text
         Else
             'Create Tab Items
             TempTabTT = "*" + Main.QuickConnectServer.Text
-            TempTabParent = Main.QuickConnectServer.Text
+            TempTabServer = Main.QuickConnectServer.Text
             Dim newTab As New TabPage
             newTab.Text = TempTabTT
             newTab.BorderStyle = BorderStyle.Fixed3D
@@ -83,7 +83,7 @@ Public Class ConnectRDP
             Main.TabControl1.SelectedIndex = Main.TabControl1.TabPages.Count - 1 'select the tab we just added
         End If
 
-        RDPClient = GetRdpValuesQC(reconnect, CredGuid, TempTabTT, TempTabParent, RDPClient)
+        RDPClient = GetRdpValuesQC(reconnect, CredGuid, TempTabTT, TempTabServer, RDPClient)
 
         RDPClient.AdvancedSettings2.GrabFocusOnConnect = True 'grab the keyboard/mouse
         If RDPClient.Parent.GetType.ToString = "System.Windows.Forms.TabPage" Then
@@ -97,17 +97,17 @@ Public Class ConnectRDP
     Public Shared Sub QuickConnectNewForm(Optional ByVal reconnect As Boolean = False, Optional ByVal ReconnectParent As Object = Nothing, Optional ByVal CredGuid As String = Nothing)
         Dim RDPClient As New myRdpClient
         Dim TempFormTT As String
-        Dim TempFormText As String
+        Dim TempFormServer As String
         Dim rdpForm As New rdpForm
         Dim screenSize As System.Drawing.Size
         Dim ResX As String, ResY As String
         If reconnect = True Then
             ReconnectParent.controls.add(rdpclient) 'add rdpclient to parent
-            TempFormText = ReconnectParent.text.remove(0, 1) 'remove *'s
+            TempFormServer = ReconnectParent.text.remove(0, 1) 'remove *'s
             TempFormTT = ReconnectParent.text
         Else
             TempFormTT = "*" + Main.QuickConnectServer.Text
-            TempFormText = Main.QuickConnectServer.Text
+            TempFormServer = Main.QuickConnectServer.Text
 
             Select Case My.Settings.Resolution
                 Case "640 x 480"
@@ -167,7 +167,7 @@ Public Class ConnectRDP
             rdpForm.Tag = "QuickConnect"
         End If
 
-        RDPClient = GetRdpValuesQC(reconnect, CredGuid, TempFormTT, TempFormText, RDPClient)
+        RDPClient = GetRdpValuesQC(reconnect, CredGuid, TempFormTT, TempFormServer, RDPClient)
 
         RDPClient.AdvancedSettings2.GrabFocusOnConnect = False 'don't grab the keyboard/mouse
         RDPClient.AdvancedSettings.EncryptionEnabled = 1

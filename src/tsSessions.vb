@@ -61,8 +61,6 @@ Public Class TSsessions
 
         ServerName = Main.QuickConnectServer.Text
         Dim blank As String = ""
-        Dim CredDomain As String = ""
-        Dim CM As String = ""
         If StoredCredentialGUID <> "" Then
             If StoredCredentialGUID = "00000000-0000-0000-0000-000000000000" Then
 
@@ -70,13 +68,13 @@ Public Class TSsessions
             Else
                 Try
 
-                    ConnectRDP.pGetCredentials(StoredCredentialGUID, blank, Me.user, Me.password, Me.domain, CredDomain, CM, blank, blank, blank, blank, blank)
-                    Dim GWImpersonate As New Impersonate(user, password, domain)
-                    GWImpersonate.BeginImpersonation()
+                    ConnectRDP.pGetCredentials(StoredCredentialGUID, blank, Me.user, Me.password, Me.domain, blank, blank, blank, blank, blank, blank, blank)
+                    Dim im As New Impersonate(user, password, domain)
+                    im.BeginImpersonation()
                     Try
                         Who(ServerName)
                     Finally
-                        GWImpersonate.EndImpersonation()
+                        im.EndImpersonation()
                     End Try
 
                 Catch ex As Exception
@@ -93,8 +91,6 @@ Public Class TSsessions
     ''' </summary>
     Public Sub Who()
         Dim blank As String = ""
-        Dim CredDomain As String = ""
-        Dim CM As String = ""
         Dim CredentialsGUID As String = ""
 
         Dim thisNode = CType(Main.TreeView1.SelectedNode, TreeNode)
@@ -145,13 +141,13 @@ Public Class TSsessions
 
                     ' Me.user, Me.password and Me.domain are passed here, and Who(Server) copies
                     ' them into the window it opens.
-                    ConnectRDP.pGetCredentials(CredentialsGUID, blank, Me.user, Me.password, Me.domain, CredDomain, CM, blank, blank, blank, blank, blank)
-                    Dim GWImpersonate As New Impersonate(Me.user, Me.password, Me.domain)
-                    GWImpersonate.BeginImpersonation()
+                    ConnectRDP.pGetCredentials(CredentialsGUID, blank, Me.user, Me.password, Me.domain, blank, blank, blank, blank, blank, blank, blank)
+                    Dim im As New Impersonate(Me.user, Me.password, Me.domain)
+                    im.BeginImpersonation()
                     Try
                         Who(ServerName)
                     Finally
-                        GWImpersonate.EndImpersonation()
+                        im.EndImpersonation()
                     End Try
 
                 Catch ex As Exception
@@ -236,12 +232,12 @@ Public Class TSsessions
                 rdpSessions = rdpUtil.GetServerSessions(ServerName)
             Case Else
                 Try
-                    Dim GWImpersonate As New Impersonate(user, password, domain)
-                    GWImpersonate.BeginImpersonation()
+                    Dim im As New Impersonate(user, password, domain)
+                    im.BeginImpersonation()
                     Try
                         rdpSessions = rdpUtil.GetServerSessions(ServerName)
                     Finally
-                        GWImpersonate.EndImpersonation()
+                        im.EndImpersonation()
                     End Try
 
                 Catch ex As Exception
@@ -279,12 +275,12 @@ Public Class TSsessions
         ' No row is selected, so there is no session to log off.
         If tsGrid.CurrentCell Is Nothing OrElse tsGrid.CurrentCell.RowIndex = -1 Then Return
         Try
-            Dim GWImpersonate As New Impersonate(user, password, domain)
-            GWImpersonate.BeginImpersonation()
+            Dim im As New Impersonate(user, password, domain)
+            im.BeginImpersonation()
             Try
                 RDPUtility.LogoffSession(ServerName, CInt(tsGrid.Rows(tsGrid.CurrentCell.RowIndex).Cells("SessionID").Value))
             Finally
-                GWImpersonate.EndImpersonation()
+                im.EndImpersonation()
             End Try
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Nothing)
