@@ -34,10 +34,10 @@ Public Class cMenuFunctions
     Public Shared Sub ReconnectToolStripMenuItem()
         ' Disconnect may change the tree selection, so the node is kept and selected again
         ' afterwards.
-        Dim myTargetNodeString As New TreeNode
-        myTargetNodeString = Main.TreeView1.SelectedNode
+        Dim myTargetNode As TreeNode
+        myTargetNode = Main.TreeView1.SelectedNode
         Disconnect(True)
-        Main.TreeView1.SelectedNode = myTargetNodeString
+        Main.TreeView1.SelectedNode = myTargetNode
     End Sub
 
 #End Region
@@ -156,7 +156,7 @@ Public Class cMenuFunctions
             If child.ImageIndex = 4 Then
                 ' rdpConnect works on the selected node, so each child is selected first. The last
                 ' child connected stays selected.
-                Main.TreeView1.SelectedNode = DirectCast(child, TreeNode)
+                Main.TreeView1.SelectedNode = child
                 Main.rdpConnect(False, Nothing, False, "", "", Nothing, False)
             End If
         Next
@@ -166,7 +166,7 @@ Public Class cMenuFunctions
         Dim intTab As Integer
         Dim mytab As Integer
         Dim mytarget As Integer = Main.TabControl1.SelectedIndex
-        Dim targetString As TreeNode
+        Dim targetNode As TreeNode
 
         Dim rdpSession As myRdpClient
 
@@ -179,11 +179,11 @@ Public Class cMenuFunctions
                         If myform.Tag = child.FullPath Then
                             ' Selecting the session's node by path lets its icon be reset to 4.
                             ' The node selected before is then restored.
-                            targetString = DirectCast(Main.TreeView1.SelectedNode, TreeNode)
+                            targetNode = DirectCast(Main.TreeView1.SelectedNode, TreeNode)
                             Main.TreeView1.SelectedPath = myform.Tag
                             Main.TreeView1.SelectedNode.ImageIndex = 4
                             Main.TreeView1.SelectedNode.SelectedImageIndex = 4
-                            Main.TreeView1.SelectedNode = DirectCast(targetString, TreeNode)
+                            Main.TreeView1.SelectedNode = targetNode
                             If TypeOf myform.Controls(0) Is TabControl Then
                                 ' A PuTTY window ends as in Main.Disconnect: its TextBox docked to
                                 ' Bottom ends plink.
@@ -241,10 +241,8 @@ Public Class cMenuFunctions
         ' On OS major versions below 6 the tree uses a ContextMenuStrip, otherwise a ContextMenu.
         ' Index 14 must stay the sort item in both menus.
         If Convert.ToInt16(ver(0)) < 6 Then ' below 6 take ContextMenuStrip else take ContextMenu
-            Dim mytype As ServerContextMenuStrip = Main.TreeView1.ContextMenuStrip
             SortA = Main.TreeView1.ContextMenuStrip.Items(14)
         Else
-            Dim mytype As ServerContextMenu = Main.TreeView1.ContextMenu
             SortA = Main.TreeView1.ContextMenu.MenuItems(14)
         End If
 
@@ -361,10 +359,10 @@ Public Class cMenuFunctions
             Case "RDP"
                 ConnectRDP.ConnectNewForm(reconnect, reconnectParent, resolutionX, resolutionY, autosize)
             Case "SSH1", "SSH2", "Telnet", "RAW", "Serial", "Rlogin"
-                Dim CKL As New ConnectPutty
+                Dim cp As New ConnectPutty
                 ' Terminal protocols take only the size. The reconnect and autosize arguments are
                 ' not passed on.
-                CKL.ConnectForm(resolutionX, resolutionY, True)
+                cp.ConnectForm(resolutionX, resolutionY, True)
             Case Else
                 Return
         End Select
