@@ -117,8 +117,8 @@ Public Class Defaults
                            MsgBoxStyle.YesNo, "Destination file already exists")
             End If
             ' The file is moved only when no mrd.db exists in the new folder (n stays 0) or the
-            ' user answered Yes, which MsgBox returns as 6.
-            If (n = 6 Or n = 0) Then
+            ' user answered Yes.
+            If (n = MsgBoxResult.Yes Or n = 0) Then
                 Dim fileFrom As String = Main.XMLConfigFilePath & "mrd.db"
                 Dim fileTo As String = XMLPathDir.Text & "mrd.db"
                 If System.IO.File.Exists(fileFrom) Then

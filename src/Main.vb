@@ -910,8 +910,7 @@ Public Class Main
         End If
     End Sub
     Private Sub QuickConnectServer_KeyDown(sender As Object, e As KeyEventArgs) Handles QuickConnectServer.KeyDown
-        ' 13 is Enter.
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
             QuickConnectServer.Text = QuickConnectServer.Text.Trim()
             If QuickConnectServer.Text = "" Then Return
             If QuickConnectServer.Text.Contains(" ") Then
@@ -934,7 +933,7 @@ Public Class Main
     End Sub
     Private Sub QuickConnectCredentials_KeyDown(sender As System.Object, e As KeyEventArgs) Handles QuickConnectCredentials.KeyDown
         Select Case e.KeyValue
-            Case 13 'Enter
+            Case Keys.Enter
                 QuickConnectServer.Text = QuickConnectServer.Text.Trim()
                 ' In VB, comparing a String to Nothing also matches "", so empty input exits here.
                 If QuickConnectServer.Text = Nothing Then
@@ -949,7 +948,7 @@ Public Class Main
                 Catch
                 End Try
 
-            Case 38 'UpArrow
+            Case Keys.Up
                 ' The list is reloaded from the database. Clear drops the selection, so the old
                 ' index is put back before the arrow key moves it.
                 Dim SInt As Integer = QuickConnectCredentials.SelectedIndex
@@ -957,7 +956,7 @@ Public Class Main
                 If SInt > 0 Then
                     QuickConnectCredentials.SelectedIndex = SInt
                 End If
-            Case 40 'DownArrow
+            Case Keys.Down
                 Dim SInt As Integer = QuickConnectCredentials.SelectedIndex
                 QuickConnectCredentialsLoad()
                 If SInt < QuickConnectCredentials.Items.Count - 1 Then
@@ -1062,7 +1061,7 @@ Public Class Main
     End Sub
 
     Private Sub SearchTextBox_KeyDown(sender As Object, e As KeyEventArgs) Handles SearchTextBox.KeyDown
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
             SearchforServer()
         End If
     End Sub

@@ -64,7 +64,7 @@ Public Class SearchResults
             Me.Width += SystemInformation.VerticalScrollBarWidth
         End If
         Me.Height = myMaxHeight
-        Me.Text = "Search results for " & Chr(34) & Main.SearchTextBox.Text & Chr(34)
+        Me.Text = "Search results for " & ControlChars.Quote & Main.SearchTextBox.Text & ControlChars.Quote
         Results.BackgroundColor = Me.BackColor
     End Sub
     Public Sub ResizeGrid(ByVal dataGrid As DataGridView, ByRef prevWidth As Integer)

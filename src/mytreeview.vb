@@ -155,7 +155,7 @@ Public Class MyTreeView
 
         Dim TempTreeViewNode As TreeNode = e.Item
 
-        GCursorTreeView = New gCursorLib.gCursor(CType(TempTreeViewNode, TreeNode), (TempTreeViewNode.Text.Length * 11), 16, 16, 80, 16, 16, 0, 80)
+        GCursorTreeView = New gCursorLib.gCursor(TempTreeViewNode, (TempTreeViewNode.Text.Length * 11), 16, 16, 80, 16, 16, 0, 80)
         With GCursorTreeView
 
             .gTextAutoFit = gCursorLib.gCursor.eTextAutoFit.Height
@@ -411,7 +411,7 @@ Public Class MyTreeView
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         Select Case m.Msg
-            Case CInt(&H21), CInt(&H7B)
+            Case &H21, &H7B
                 Dim TreePos As System.Drawing.Point
                 With Main.TreeView1
                     TreePos = .PointToClient(System.Windows.Forms.Cursor.Position)
