@@ -237,7 +237,7 @@ Public Class Main
     End Sub
     Public Function SortNode(ByVal so As System.Windows.Forms.SortOrder)
 
-        Dim cloneStore As TreeNode = New TreeNode
+        Dim cloneStore As TreeNode
         Dim fNode As TreeNode = CType(TreeView1.SelectedNode, TreeNode)
         Dim A() As String
 
@@ -650,7 +650,7 @@ Public Class Main
     End Sub
     Private Sub Disconnect(Optional Reconnect As Boolean = False)
         'Disconnect Connection from the TabControl or the Overview Page
-        Dim rdpclient As New myRdpClient
+        Dim rdpclient As myRdpClient
         ' Tag "fullscreen" marks a node whose session runs in its own form. That form is found by
         ' its Tag matching the node's FullPath.
         If TreeView1.SelectedNode.Tag = "fullscreen" Then
@@ -789,8 +789,7 @@ Public Class Main
     ''' </summary>
     Function FileExists(FileFullPath As String) As Boolean
         Dim fi As New FileInfo(FileFullPath)
-        Dim f_exists As Boolean = fi.Exists
-        Return f_exists
+        Return fi.Exists
     End Function
 #Region "Context Menus"
     '*******************************************
@@ -810,7 +809,7 @@ Public Class Main
         End If
     End Sub
     Private Sub ReconnectToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ReconnectToolStripMenuItem1.Click
-        Dim Tnode As New TreeNode()
+        Dim Tnode As TreeNode
         Dim TMP As TabPage = TabControl1.SelectedTab
         ' Disconnect works on the selected node, so the selection moves to the tab's path and is
         ' restored afterwards.
@@ -824,7 +823,7 @@ Public Class Main
         End If
     End Sub
     Private Sub DisconnectToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles DisconnectToolStripMenuItem1.Click
-        Dim Tnode As New TreeNode()
+        Dim Tnode As TreeNode
         Dim TMP As TabPage = TabControl1.SelectedTab
         ' Quick connect tabs are recognised here by the Tag "QuickConnect", and elsewhere by the
         ' "*" text prefix.

@@ -16,7 +16,7 @@ Public Class SSH
     Dim TimerCount As Integer = 0
 
     Public Shared Sub sshConnect(ByVal sshPort As String, ByVal UserName As String, ByVal Password As String, ByVal rLocalPort As String, ByVal RemoteHost As String, ByVal RemotePort As String, ByVal sshServer As String, ByRef plinkProcessID As String)
-        Dim plinkProcess As New Process
+        Dim plinkProcess As Process
         plinkProcess = Process.Start(New ProcessStartInfo("plink.exe", "-P " + QuoteArgument(sshPort) + " -l " + QuoteArgument(UserName) + " -pw " + QuoteArgument(Password) + " -L " + QuoteArgument("localhost:" + rLocalPort + ":" + RemoteHost + ":" + RemotePort) + " -C " + QuoteArgument(sshServer)) With {.CreateNoWindow = False, .RedirectStandardOutput = False, .RedirectStandardInput = False, .RedirectStandardError = False, .UseShellExecute = False})
         plinkProcessID = plinkProcess.Id
         Main.TextBox1.Text = rLocalPort

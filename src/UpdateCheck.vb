@@ -62,7 +62,6 @@ Public Class UpdateCheck
         Dim nver1 As String = ""
         Dim cverCheck As String() = Nothing
         Dim newverCheck As String() = Nothing
-        Dim NewerVersion As Boolean = False
         Dim Position As Integer = 0
         Try
             Net.ServicePointManager.Expect100Continue = True
@@ -106,7 +105,6 @@ Public Class UpdateCheck
         Dim nver1 As String = ""
         Dim cverCheck As String() = Nothing
         Dim newverCheck As String() = Nothing
-        Dim NewerVersion As Boolean = False
         Dim Position As Integer = 0
         BetaCheck()
         Try
@@ -139,7 +137,7 @@ Public Class UpdateCheck
 
     Private Sub DownloadUpdate()
         Dim TempPath As String = System.Environment.GetEnvironmentVariable("TEMP")
-        Dim proc As New Process
+        Dim proc As Process
         Dim Info As New ProcessStartInfo(TempPath & "\mrdsetup.exe")
         DownloadFile(UpdateURL, TempPath & "\mrdsetup.exe")
         If StopThread = True Then

@@ -308,9 +308,7 @@ Public Class ConnectRDP
         Dim Connect_ShowContentsWhenDragging As Integer
         Dim Connect_Themes As Integer
         Dim Connect_BitmapCaching As Integer
-        Dim ConCredUseName As String
         Dim ConCredUseParent As Boolean
-        Dim screenSize As System.Drawing.Size
         Dim randGen As New Random(CInt(DateTime.Now.Ticks Mod Int32.MaxValue)) 'seed with the current time
         Dim rand_port = randGen.Next(10000, 32001)
         Dim randString As String
@@ -574,8 +572,6 @@ Public Class ConnectRDP
         Dim Connect_Separate_Window As Boolean
         Dim Connect_Port As String
         Dim Connect_Console As Boolean
-        Dim ConCredUseParent As Boolean
-        Dim ConCredUseName As String
         Dim Connect_LocalDrives As Boolean
         Dim Connect_Printer As Boolean
         Dim Connect_Serial As Boolean
@@ -607,8 +603,6 @@ Public Class ConnectRDP
         Dim Connect_AutoSize As Boolean
         Dim randString As String
 
-        Dim rdpForm As New rdpForm
-        Dim screenSize As System.Drawing.Size
         Dim randGen As New Random(CInt(DateTime.Now.Ticks Mod Int32.MaxValue)) 'seed with the current time
         Dim rand_port = randGen.Next(10000, 32001)
 

@@ -188,8 +188,8 @@ Public Class myRdpClient
     '
     Private Sub myRdpClient_OnDisconnected(ByVal sender As Object, ByVal e As IMsTscAxEvents_OnDisconnectedEvent) Handles MyBase.OnDisconnected
         ' The client is not disposed here. It is moved into Main.RdpCleanUp in every branch.
-        Dim myTreeNode As New TreeNode
-        Dim mySender As New myRdpClient
+        Dim myTreeNode As TreeNode
+        Dim mySender As myRdpClient
         Dim myParenttype As String = Nothing
 
         '

@@ -9,7 +9,6 @@ Public Class ovFunctions
         'add new overview
         Try
             Dim VCFull As ScreenCapture = New ScreenCapture()
-            Dim VCFullImage As PictureBox = New PictureBox()
             Dim tabindex As Integer = Main.TabControl1.SelectedIndex - 1
             Dim captureFull As Image = VCFull.CaptureWindow(Main.TabControl1.SelectedTab.Handle)
 
@@ -45,7 +44,6 @@ Public Class ovFunctions
             'update overview
             Try
                 Dim VCFull As ScreenCapture = New ScreenCapture()
-                Dim VCFullImage As PictureBox = New PictureBox()
                 Dim tabindex As Integer = Main.TabControl1.SelectedIndex - 1
                 Dim captureFull As Image = VCFull.CaptureWindow(Main.TabControl1.SelectedTab.Handle)
 

@@ -5,14 +5,12 @@ Public Class rdpForm
     Private Converting As Boolean = False
 
     Private Sub t_MinTrayBtnClicked(sender As Object, e As EventArgs) Handles t.MinTrayBtnClicked
-        Dim a As Form = Me
-
-        Select Case a.Controls(0).GetType.ToString
+        Select Case Me.Controls(0).GetType.ToString
 
             Case "MyRemoteDesktop.myRdpClient"
                 Dim NewTab As New TabPage
-                Dim Temp As MyRemoteDesktop.myRdpClient = a.Controls(0)
-                NewTab.Text = a.Text
+                Dim Temp As MyRemoteDesktop.myRdpClient = Me.Controls(0)
+                NewTab.Text = Me.Text
                 NewTab.BorderStyle = BorderStyle.Fixed3D
                 NewTab.ContextMenuStrip = Main.TabContextMenu
                 NewTab.Controls.Add(Temp)
@@ -26,8 +24,8 @@ Public Class rdpForm
                     ' Any failure finding or updating the tree node is ignored; the tab has
                     ' already been added.
                     Try
-                        NewTab.Tag = a.Tag
-                        a.Tag = "converted"
+                        NewTab.Tag = Me.Tag
+                        Me.Tag = "converted"
                         Main.TreeView1.SelectedPath = NewTab.Tag
                         Main.TreeView1.SelectedNode.Tag = ""
                         Main.TreeView1.SelectedNode.ImageIndex = 5
@@ -37,13 +35,13 @@ Public Class rdpForm
                 End If
 
             Case "MyRemoteDesktop.TabControl"
-                Dim Temp As TabControl = a.Controls(0)
+                Dim Temp As TabControl = Me.Controls(0)
                 Dim NewTab As TabPage = Temp.TabPages(0)
                 Temp.TabsVisible = False
                 Main.TabControl1.TabPages.Add(NewTab)
                 Try
-                    NewTab.Tag = a.Tag
-                    a.Tag = "converted"
+                    NewTab.Tag = Me.Tag
+                    Me.Tag = "converted"
                     Main.TreeView1.SelectedPath = NewTab.Tag
                     Main.TreeView1.SelectedNode.Tag = ""
                     Main.TreeView1.SelectedNode.ImageIndex = 5
@@ -55,7 +53,7 @@ Public Class rdpForm
         ' Set before Dispose so the Disposed handler only removes this form from FormsCollection
         ' and leaves the tree icon and the moved session alone.
         Converting = True
-        a.Dispose()
+        Me.Dispose()
         ' Add appends, so the new tab is the last page.
         Main.TabControl1.SelectedIndex = Main.TabControl1.TabPages.Count - 1
 
