@@ -1,4 +1,4 @@
-''' <summary>Job 5: credentials added, edited and deleted through CredentialsSettings and the SSH dialog.</summary>
+''' <summary>Credentials added, edited and deleted through CredentialsSettings and the SSH dialog.</summary>
 Public Class CredentialsTests
     Private ReadOnly Property Form As CredentialsSettings
         Get

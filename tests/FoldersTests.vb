@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 3 and 4: root folders, folders and connections added, edited, renamed and deleted from the
+''' Root folders, folders and connections added, edited, renamed and deleted from the
 ''' toolbar and the tree menu, filling the forms the program opens and pressing their OK.
 ''' </summary>
 Public Class FoldersTests
@@ -21,7 +21,7 @@ Public Class FoldersTests
     End Sub
 
     <Fact>
-    Public Sub Job3_RootFolderAndFolder_AddEditRenameDelete()
+    Public Sub RootFolderAndFolder_AddEditRenameDelete()
         Fresh()
         Main.NewRootToolStripButton.PerformClick()
         Assert.Equal("New Root Folder", Forms.RootFolderSettings.FolderName.Text)
@@ -73,7 +73,7 @@ Public Class FoldersTests
     End Sub
 
     <Fact>
-    Public Sub Job4_Connection_AddFromToolbarEditRenameDelete()
+    Public Sub Connection_AddFromToolbarEditRenameDelete()
         Fresh()
         Main.AddToolStripButton.PerformClick()
         Dim add = Forms.ConnectionSettings

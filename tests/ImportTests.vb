@@ -1,4 +1,4 @@
-''' <summary>Job 2: credentials.xml and servers.xml beside a new mrd.db are imported by CreateDB.</summary>
+''' <summary>credentials.xml and servers.xml beside a new mrd.db are imported by CreateDB.</summary>
 Public Class ImportTests
     Private Const CredentialsXml As String = "<CredentialsFolder>" &
         "<Credentials Name='Admin' UseSSH='False' SSHSettings='' Guid='g-1'><Description>Domain admin</Description><UserName>administrator</UserName><Password>pw1</Password><Domain>CORP</Domain><PasswordPrompt>False</PasswordPrompt></Credentials>" &

@@ -1,4 +1,4 @@
-''' <summary>Jobs 12, 13 and 21: search, Program Defaults, the pinned tree panel and the info bar.</summary>
+''' <summary>Search, Program Defaults, the pinned tree panel and the info bar.</summary>
 Public Class MainWindowTests
     Private Shared Sub LoadTree(sql As String)
         If sql <> "" Then Exec(sql)
@@ -9,7 +9,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job12_Search_FindsByNameOrServerWithTreePath()
+    Public Sub Search_FindsByNameOrServerWithTreePath()
         NewDataFolder()
         LoadTree("insert into Connections (id, Type, Name, Description, Credentials, ServerName, ParentID, OrderBy) values " &
                  "(2, 'Folder', 'Lab', '', '00000000-0000-0000-0000-000000000000', null, 1, 0), " &
@@ -39,7 +39,7 @@ Public Class MainWindowTests
     End Function
 
     <Fact>
-    Public Sub Job12_Search_WithoutDatabase_ShowsTheErrorThenNotFound()
+    Public Sub Search_WithoutDatabase_ShowsTheErrorThenNotFound()
         NewDataFolder(False)
         Dim boxes As New List(Of Form)
         Dim answers = AnswerDialogs(boxes)
@@ -53,7 +53,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job13_ProgramDefaults_BrowseCancelledOrDoubledSeparator_KeepsDatabase()
+    Public Sub ProgramDefaults_BrowseCancelledOrDoubledSeparator_KeepsDatabase()
         Dim folder = NewDataFolder()
         LoadTree("insert into Connections (Type, Name, Description, ParentID) values ('Connection', 'kept', '', 1)")
         ' The folder as the program keeps it: StartupPath and a backslash.
@@ -75,7 +75,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job13_ProgramDefaults_SaveComesBackAndMovesDatabase()
+    Public Sub ProgramDefaults_SaveComesBackAndMovesDatabase()
         Dim oldFolder = NewDataFolder()
         LoadTree("")
         Dim newFolder = Path.Combine(Path.GetTempPath(), "mrdmove-" & Guid.NewGuid().ToString("N"))
@@ -111,7 +111,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job21_PinCollapsesAndRestoresTree_InfoBarShowsDescription()
+    Public Sub PinCollapsesAndRestoresTree_InfoBarShowsDescription()
         NewDataFolder()
         LoadTree("")
         Dim width As Integer = Main.Panel1.Width

@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
 
-''' <summary>Jobs 18 and 9 for PuTTY protocols: a RAW session in a tab through plink (stubs/plink.exe).</summary>
+''' <summary>PuTTY protocols: a RAW session in a tab through plink (stubs/plink.exe).</summary>
 Public Class PuttyTests
     Private Listener As TcpListener
     Private Node As MyRemoteDesktop.TreeNode

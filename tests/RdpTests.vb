@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports System.Text
 
 ''' <summary>
-''' Jobs 6, 7, 9, 10, 11 and 19: RDP sessions against a TCP listener on 127.0.0.1 standing for the
+''' RDP sessions against a TCP listener on 127.0.0.1 standing for the
 ''' server. The client posts its disconnects to the UI thread, so the checks pump messages.
 ''' </summary>
 Public Class RdpTests
@@ -77,7 +77,7 @@ Public Class RdpTests
     End Function
 
     <Fact>
-    Public Sub Job6_ConnectInTab_SendsOwnOrFolderUser_ThumbnailAndIcon5()
+    Public Sub ConnectInTab_SendsOwnOrFolderUser_ThumbnailAndIcon5()
         Dim web As TcpClient = Nothing, db As TcpClient = Nothing
         Dim node = SelectNode("Connections/Lab/web01")
         Main.rdpConnect()
@@ -93,7 +93,7 @@ Public Class RdpTests
     End Sub
 
     <Fact>
-    Public Sub Job7_NewWindowAt800x600_AndSeparateWindowRow()
+    Public Sub NewWindowAt800x600_AndSeparateWindowRow()
         Dim web As TcpClient = Nothing, win As TcpClient = Nothing
         Dim node = SelectNode("Connections/Lab/web01")
         cMenuFunctions.X600ToolStripMenuItem()
@@ -119,7 +119,7 @@ Public Class RdpTests
     ''' exceptions Mono drops: a handler added after the program's shows that the program's ran through.
     ''' </summary>
     <Fact>
-    Public Sub Job7_FullScreenWindowTurnedIntoTab_LeavesFullScreenInItsTab()
+    Public Sub FullScreenWindowTurnedIntoTab_LeavesFullScreenInItsTab()
         Dim web As TcpClient = Nothing
         Dim node = SelectNode("Connections/Lab/web01")
         cMenuFunctions.FullscreenToolStripMenuItem()
@@ -139,7 +139,7 @@ Public Class RdpTests
     End Sub
 
     <Fact>
-    Public Sub Job9_ReconnectInSameTab_DisconnectAndDroppedServerCloseTab()
+    Public Sub ReconnectInSameTab_DisconnectAndDroppedServerCloseTab()
         Dim first As TcpClient = Nothing, second As TcpClient = Nothing, third As TcpClient = Nothing
         Dim node = SelectNode("Connections/Lab/web01")
         Main.rdpConnect()
@@ -164,7 +164,7 @@ Public Class RdpTests
     End Sub
 
     <Fact>
-    Public Sub Job10_DetachToWindow_ReachedByReconnectAndDisconnect()
+    Public Sub DetachToWindow_ReachedByReconnectAndDisconnect()
         Dim first As TcpClient = Nothing, second As TcpClient = Nothing
         Dim node = SelectNode("Connections/Lab/web01")
         Main.rdpConnect()
@@ -184,7 +184,7 @@ Public Class RdpTests
     End Sub
 
     <Fact>
-    Public Sub Job11_QuickConnect_WithNoneAndSavedCredential_ThenDisconnect()
+    Public Sub QuickConnect_WithNoneAndSavedCredential_ThenDisconnect()
         Dim plain As TcpClient = Nothing, saved As TcpClient = Nothing
         Main.QuickConnectCredentials.PerformClick()
         Main.QuickConnectServer.Text = "  "
@@ -212,13 +212,13 @@ Public Class RdpTests
     End Sub
 
     ''' <summary>
-    ''' Job 19: credentials with "Use SSH tunnel" make the program start plink with a -L forward to
+    ''' Credentials with "Use SSH tunnel" make the program start plink with a -L forward to
     ''' Debian's sshd (started here on a free loopback port, own host key, a throwaway user whose
     ''' password holds a colon, the stored SSH settings' field separator) and connect the client
     ''' through it; Disconnect ends that plink.
     ''' </summary>
     <Fact>
-    Public Sub Job19_SshTunnel_CarriesTheSession_DisconnectEndsPlink()
+    Public Sub SshTunnel_CarriesTheSession_DisconnectEndsPlink()
         Dim free As New TcpListener(IPAddress.Loopback, 0)
         free.Start()
         Dim sshPort As Integer = CType(free.LocalEndpoint, IPEndPoint).Port

@@ -1,7 +1,7 @@
 Imports System.Linq
 Imports System.Reflection
 
-''' <summary>Jobs 15 and 16: terminal-server sessions, read from the wtsapi32 stand-in's files.</summary>
+''' <summary>Terminal-server sessions, read from the wtsapi32 stand-in's files.</summary>
 Public Class SessionsTests
     Private Shared ReadOnly Sessions As String = String.Join(vbLf, {"0,Services,Disconnected,,", "1,Console,Active,alice,ALICE-PC", "2,RDP-Tcp#4,Disconnected,bob,", "65536,RDP-Tcp,Listen,,", ""})
 

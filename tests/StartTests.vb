@@ -1,4 +1,4 @@
-''' <summary>Job 1: a new or older mrd.db at start, and the saved settings.</summary>
+''' <summary>A new or older mrd.db at start, and the saved settings.</summary>
 Public Class StartTests
     <Fact>
     Public Sub CreateDB_MakesBothRootsWithIdOne()

@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>Jobs 8, 14 and 20: the tree's right-click menu, sorting, dragging nodes and tabs, copying a server's name and address.</summary>
+''' <summary>The tree's right-click menu, sorting, dragging nodes and tabs, copying a server's name and address.</summary>
 Public Class TreeTests
     ''' <summary>Connections/Servers holds zeta, alpha, mike; Connections/Lab holds alpha, beta; one credential.</summary>
     Private Shared Sub LoadTree()

@@ -1,6 +1,6 @@
 Imports System.Runtime.Serialization.Formatters.Binary
 
-''' <summary>Job 22: a tree snapshot populates another tree, also after serializing it.</summary>
+''' <summary>A tree snapshot populates another tree, also after serializing it.</summary>
 Public Class TreeViewDataTests
     <Fact>
     Public Sub Snapshot_PopulatesAnotherTree()

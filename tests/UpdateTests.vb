@@ -2,7 +2,7 @@ Imports System.Linq
 Imports System.Net
 Imports System.Net.Sockets
 
-''' <summary>Job 17: the update check at start and the Upgrade download against a server on 127.0.0.1.</summary>
+''' <summary>The update check at start and the Upgrade download against a server on 127.0.0.1.</summary>
 Public Class UpdateTests
     Private Shared ReadOnly Current As Version = MyRemoteDesktop.My.MyProject.Application.Info.Version
     ''' <summary>What the server below answers for version.txt and beta/version.txt.</summary>
