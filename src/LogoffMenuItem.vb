@@ -8,17 +8,17 @@ Public Class LogoffMenuItem
 
     Protected Overrides Sub OnClick(e As EventArgs)
         MyBase.OnClick(e)
-        Dim myRDPForm As myRdpClient = Main.TabControl1.SelectedTab.Controls(0)
+        Dim myRdp As myRdpClient = Main.TabControl1.SelectedTab.Controls(0)
         Dim user As String = ""
         Dim password As String = ""
         Dim domain As String = ""
         Dim blank As String = ""
-        ConnectRDP.pGetCredentials(myRDPForm.CredGuid, blank, user, password, domain, blank, blank, blank, blank, blank, blank, blank)
+        ConnectRDP.pGetCredentials(myRdp.CredGuid, blank, user, password, domain, blank, blank, blank, blank, blank, blank, blank)
         Try
             Dim im As New Impersonate(user, password, domain)
             im.BeginImpersonation()
             Try
-                TS.RDPUtility.LogoffSession(myRDPForm.Server, Split(Text, ":")(0))
+                TS.RDPUtility.LogoffSession(myRdp.Server, Split(Text, ":")(0))
             Finally
                 im.EndImpersonation()
             End Try

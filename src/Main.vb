@@ -1244,10 +1244,10 @@ Public Class Main
         ' There is nothing to list on the Overview tab (index 0), nor on a PuTTY tab (its TextBox).
         If TabControl1.SelectedIndex < 1 OrElse Not TypeOf TabControl1.SelectedTab.Controls(0) Is myRdpClient Then Exit Sub
         Dim mySessions As TS.RDPSessionCollection = Nothing
-        Dim myRDPForm As myRdpClient = TabControl1.SelectedTab.Controls(0)
+        Dim myRdp As myRdpClient = TabControl1.SelectedTab.Controls(0)
 
         'Get Credentials
-        Dim myGuid As String = myRDPForm.CredGuid
+        Dim myGuid As String = myRdp.CredGuid
 
         Dim domain As String
         Dim username As String
@@ -1262,7 +1262,7 @@ Public Class Main
             ' throws. Any error is shown and leaves mySessions as Nothing.
             im.BeginImpersonation()
             Try
-                mySessions = t.GetServerSessions(myRDPForm.Server)
+                mySessions = t.GetServerSessions(myRdp.Server)
             Finally
                 im.EndImpersonation()
             End Try
@@ -1284,8 +1284,8 @@ Public Class Main
     End Sub
     Private Sub LogoffUser_DropDownItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles LogoffUser.DropDownItemClicked
         'Log Off User
-        Dim myRDPForm As myRdpClient = TabControl1.SelectedTab.Controls(0)
-        Dim myGuid As String = myRDPForm.CredGuid
+        Dim myRdp As myRdpClient = TabControl1.SelectedTab.Controls(0)
+        Dim myGuid As String = myRdp.CredGuid
 
         Dim domain As String
         Dim username As String
@@ -1299,7 +1299,7 @@ Public Class Main
             Dim im As Impersonate = New Impersonate(username, password, domain)
             im.BeginImpersonation()
             Try
-                TS.RDPUtility.LogoffSession(myRDPForm.Server, myarray(0))
+                TS.RDPUtility.LogoffSession(myRdp.Server, myarray(0))
             Finally
                 im.EndImpersonation()
             End Try
@@ -1321,10 +1321,10 @@ Public Class Main
         LogoffMenu.MenuItems.Clear()
         If TabControl1.SelectedIndex < 1 OrElse Not TypeOf TabControl1.SelectedTab.Controls(0) Is myRdpClient Then Exit Sub
         Dim mySessions As TS.RDPSessionCollection = Nothing
-        Dim myRDPForm As myRdpClient = TabControl1.SelectedTab.Controls(0)
+        Dim myRdp As myRdpClient = TabControl1.SelectedTab.Controls(0)
 
         'Get Credentials
-        Dim myGuid As String = myRDPForm.CredGuid
+        Dim myGuid As String = myRdp.CredGuid
 
         Dim domain As String
         Dim username As String
@@ -1336,7 +1336,7 @@ Public Class Main
             Dim im As Impersonate = New Impersonate(username, password, domain)
             im.BeginImpersonation()
             Try
-                mySessions = t.GetServerSessions(myRDPForm.Server)
+                mySessions = t.GetServerSessions(myRdp.Server)
             Finally
                 im.EndImpersonation()
             End Try

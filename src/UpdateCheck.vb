@@ -69,12 +69,12 @@ Public Class UpdateCheck
             wClient.Headers.Add("user-agent", BrowserAgent)
             nver = wClient.DownloadString(CheckUpdateURL)
             cver = My.Application.Info.Version.ToString
-            cverCheck = nver.Split(".")
-            newverCheck = cver.Split(".")
+            newverCheck = nver.Split(".")
+            cverCheck = cver.Split(".")
             For Position = 0 To 3
-                nver1 &= cverCheck(Position)
-                cver1 &= newverCheck(Position)
-                If cverCheck(Position) < newverCheck(Position) Then
+                nver1 &= newverCheck(Position)
+                cver1 &= cverCheck(Position)
+                If newverCheck(Position) < cverCheck(Position) Then
                     Exit For
                 End If
                 If nver1 > cver1 Then
@@ -113,12 +113,12 @@ Public Class UpdateCheck
             wClient.Headers.Add("user-agent", BrowserAgent)
             nver = wClient.DownloadString(CheckUpdateURL)
             cver = My.Application.Info.Version.ToString
-            cverCheck = nver.Split(".")
-            newverCheck = cver.Split(".")
+            newverCheck = nver.Split(".")
+            cverCheck = cver.Split(".")
             For Position = 0 To 3
-                nver1 &= cverCheck(Position)
-                cver1 &= newverCheck(Position)
-                If cverCheck(Position) < newverCheck(Position) Then
+                nver1 &= newverCheck(Position)
+                cver1 &= cverCheck(Position)
+                If newverCheck(Position) < cverCheck(Position) Then
                     Exit For
                 End If
                 If nver1 > cver1 Then

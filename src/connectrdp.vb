@@ -311,7 +311,7 @@ Public Class ConnectRDP
         Dim ConCredUseParent As Boolean
         Dim randGen As New Random(CInt(DateTime.Now.Ticks Mod Int32.MaxValue)) 'seed with the current time
         Dim rand_port = randGen.Next(10000, 32001)
-        Dim randString As String
+        Dim plinkProcessID As String
         Dim node As TreeNode = Main.TreeView1.SelectedNode
         Dim cn As New SQLite.SQLiteConnection
         cn.ConnectionString = Main.myDataSource
@@ -519,8 +519,8 @@ Public Class ConnectRDP
             RdpClient.AdvancedSettings6.RDPPort = rand_port
             RdpClient.Dock = DockStyle.Fill
             RdpClient.DisconnectedText = "Attempting to connect to SSH server"
-            SSH.sshConnect(Connect_SSHPort, Connect_SSHUser, Connect_SSHPWord, rand_port, Connect_Server, Connect_Port, Connect_SSHHost, randString)
-            RdpClient.Tag = randString
+            SSH.sshConnect(Connect_SSHPort, Connect_SSHUser, Connect_SSHPWord, rand_port, Connect_Server, Connect_Port, Connect_SSHHost, plinkProcessID)
+            RdpClient.Tag = plinkProcessID
             RdpClient.DisconnectedText = "Disconnected"
         Else
             RdpClient.Server = Connect_Server
@@ -601,7 +601,7 @@ Public Class ConnectRDP
         Dim Connect_Themes As Integer
         Dim Connect_BitmapCaching As Integer
         Dim Connect_AutoSize As Boolean
-        Dim randString As String
+        Dim plinkProcessID As String
 
         Dim randGen As New Random(CInt(DateTime.Now.Ticks Mod Int32.MaxValue)) 'seed with the current time
         Dim rand_port = randGen.Next(10000, 32001)
@@ -756,8 +756,8 @@ Public Class ConnectRDP
             RdpClient.AdvancedSettings2.RDPPort = rand_port
             RdpClient.Dock = DockStyle.Fill
             RdpClient.DisconnectedText = "Attempting to connect to SSH server"
-            SSH.sshConnect(Connect_SSHPort, Connect_SSHUser, Connect_SSHPWord, rand_port, ConServer, Connect_Port, Connect_SSHHost, randString)
-            RdpClient.Tag = randString
+            SSH.sshConnect(Connect_SSHPort, Connect_SSHUser, Connect_SSHPWord, rand_port, ConServer, Connect_Port, Connect_SSHHost, plinkProcessID)
+            RdpClient.Tag = plinkProcessID
             RdpClient.DisconnectedText = "Disconnected"
         Else
             RdpClient.Server = ConServer
