@@ -503,7 +503,6 @@ Public Class MyTreeView
         Else 'targetTreeNode is connection. treat as peer
             dropNodes = targetTreeNode.Parent.Nodes
         End If
-        Dim logtext As String = ""
         For Each mytreenode As TreeNode In dropNodes
             ' AddWithValue appends, so parameters are cleared on every pass.
             asqlitecommand1.Parameters.Clear()
@@ -531,7 +530,6 @@ Public Class MyTreeView
 
         Dim orderByID As Integer = 0
         Dim dropTreeType As String = ""
-        Dim targetTreeParentID As Integer = 0
         Dim selectedNode As TreeNode = Main.TreeView1.SelectedNode
 
         If selectedNode.Type = "CredentialsRoot" Then

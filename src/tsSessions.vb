@@ -29,7 +29,6 @@ Public Class TSsessions
     Public Sub qWho()
 
         Dim StoredCredentialGUID As String = ""
-        Dim StoredCredentialName As String = ""
         ' User's typed in server name, not the complete name.
         Main.QuickConnectServer.Text = Main.QuickConnectServer.Text.Trim
         ' An empty entry or "-" means no stored credential. Both map to the all-zero GUID and take

@@ -16,7 +16,6 @@ Public Class TabControl
     Private Sub TabControl_GiveFeedback(ByVal sender As Object, ByVal e As System.Windows.Forms.GiveFeedbackEventArgs) Handles Me.GiveFeedback
 
         Dim MyScreenshot As New ScreenShot.ScreenCapture
-        Dim rec As Rectangle = Me.GetTabRect(Me.SelectedIndex)
 
         'setup a custom mouse cursor, and display it instead of the default cursor
         e.UseDefaultCursors = False
